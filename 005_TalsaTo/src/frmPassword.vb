@@ -1,0 +1,45 @@
+Public Class frmPassword
+    Private strPassword As String = ""
+    Private blnPassed As String = False
+    Sub New(ByRef strPword As String)
+
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        ' Add any initialization after the InitializeComponent() call.
+        strPassword = strPword
+
+    End Sub
+
+    Private Sub frmPassword_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Me.BringToFront()
+        ' Keeps the dialog above the host application's windows.
+        Me.TopMost = True
+    End Sub
+
+    ''' <summary>
+    ''' Case-sensitive, culture-aware comparison; only an exact match sets the flag, so a wrong
+    ''' entry just closes the dialog with Passed left False.
+    ''' </summary>
+    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
+
+        If String.Compare(Me.txtPassword.Text, strPassword) = 0 Then blnPassed = True
+
+        ' Hiding ends a modal ShowDialog but keeps the form, so the caller can still read Passed.
+        Me.Hide()
+    End Sub
+
+    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
+
+        Me.Hide()
+    End Sub
+
+    ReadOnly Property Passed()
+
+        Get
+            Return blnPassed
+        End Get
+
+    End Property
+
+End Class
