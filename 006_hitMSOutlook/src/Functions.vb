@@ -36,6 +36,8 @@ Inherits hit.MSOutlook.Connection
         Dim lngMin As Integer = SFolder.GetLowerBound(0)
         Dim lngMax As Integer = SFolder.GetUpperBound(0) + 1
         Dim xFolders(lngMax) As Outlook.Folder
+        ' The path starts at the root folder of the first store.
+        xFolders(lngMin) = m_ns.Folders.GetFirst()
         For lngIdx As Integer = lngMin To lngMax - 1
             xFolders(lngIdx + 1) = xFolders(lngIdx).Folders(SFolder(lngIdx))
         Next
