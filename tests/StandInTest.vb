@@ -26,6 +26,41 @@ Public MustInherit Class StandInTest
         Return sPath
     End Function
 
+    ''' <summary>The QuoteWerks install folder of the stand-in, as QuoteWerks reports it.</summary>
+    Protected ReadOnly Property QuoteWerksFolder As String
+        Get
+            Return DataPath("QuoteWerks")
+        End Get
+    End Property
+
+    ''' <summary>Starts the stand-in QuoteWerks with this state (the inside of its root element).</summary>
+    Protected Sub RunQuoteWerks(ByVal attributes As String, ByVal content As String)
+        WriteData("QuoteWerks\QuoteWerks.xml", "<QuoteWerks " & attributes & ">" & content & "</QuoteWerks>")
+    End Sub
+
+    ''' <summary>The base copy of the registration file, in the QuoteWerks install folder.</summary>
+    Protected Sub InstallRegInfo()
+        Directory.CreateDirectory(QuoteWerksFolder)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "reginfo.lic"), Path.Combine(QuoteWerksFolder, "reginfo.lic"), True)
+    End Sub
+
+    Private Shared s_licenceServer As Threading.Thread
+
+    ''' <summary>Starts the licence server stand-in in this process, once.</summary>
+    Protected Shared Sub StartLicenceServer()
+        If s_licenceServer Is Nothing Then
+            ' Where one already listens on the port, that one answers.
+            s_licenceServer = New Threading.Thread(Sub()
+                                                       Try
+                                                           StandIn.LicenceServer.Main({})
+                                                       Catch ex As Net.Sockets.SocketException
+                                                       End Try
+                                                   End Sub) With {.IsBackground = True}
+            s_licenceServer.Start()
+            Threading.Thread.Sleep(300)
+        End If
+    End Sub
+
     Public Overridable Sub Dispose() Implements IDisposable.Dispose
         Environment.SetEnvironmentVariable("TALSATO_STANDIN", Nothing)
         Try

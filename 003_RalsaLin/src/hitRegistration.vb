@@ -284,29 +284,7 @@ Public Class hitRegistration
     End Function
 
     Public Function GetEncryptedIdentifier(ByRef identifier As String) As String
-        Dim r As String = ""
-        Dim i As Integer
-        For i = 1 To Len(identifier) \ Len("$&1@~##^$1**£3)!(¬`,1.;£:") + 1
-            r &= "$&1@~##^$1**£3)!(¬`,1.;£:"
-        Next
-        Dim c() As Char = Left(r, Len(identifier)).ToCharArray
-        Dim v() As Char = identifier.ToCharArray
-
-        ' OK, change up the identifier then pass it off
-        For i = LBound(v) To UBound(v)
-            If i Mod 2 <> 0 Then
-                v(i) = ChrW(AscW(v(i).ToString) Xor AscW(c(i).ToString) - 26)
-            Else
-                v(i) = ChrW(AscW(v(i).ToString) Xor AscW(c(i).ToString) - 20)
-            End If
-
-            ' In case we get a null
-            If Asc(v(i).ToString) = 0 Then
-                v(i) = "@"
-            End If
-        Next
-
-        GetEncryptedIdentifier = New String(v)
+        GetEncryptedIdentifier = hit.Shared.Registration.License.GetEncryptedIdentifier(identifier)
     End Function
 
     Public Sub Destroy(ByRef s As String)
