@@ -44,6 +44,15 @@ Public MustInherit Class StandInTest
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "reginfo.lic"), Path.Combine(QuoteWerksFolder, "reginfo.lic"), True)
     End Sub
 
+    ''' <summary>The sample Sage 50 company of the stand-ins (as in stubs/standin), as Sage50\Demo.</summary>
+    Protected Sub UseSampleSageCompany()
+        Dim source As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "stubs", "standin", "Sage50", "Demo")
+        Directory.CreateDirectory(DataPath("Sage50\Demo"))
+        For Each sFile As String In Directory.GetFiles(source)
+            File.Copy(sFile, Path.Combine(DataPath("Sage50\Demo"), Path.GetFileName(sFile)))
+        Next
+    End Sub
+
     Private Shared s_licenceServer As Threading.Thread
 
     ''' <summary>Starts the licence server stand-in in this process, once.</summary>
