@@ -203,7 +203,7 @@ Public Class hitSageCustomer
 
             ' This field is only written when m_version is 12 or more; m_version must convert with
             ' CInt or this line throws.
-            If CInt(m_version) >= 12 Then oSDataRecord.Fields.Item("OVERRIDE_PRODUCT_NOMINAL").Value = CByte(frm.chkTaxCode.Checked)
+            If CInt(m_version) >= 12 Then oSDataRecord.Fields.Item("OVERRIDE_PRODUCT_NOMINAL").Value = CByte(frm.chkNominalCode.Checked)
 
             '@DEF_TAX_CODE
             oSDataRecord.Fields.Item("DEF_TAX_CODE").Value = frm.cboTaxCode.SelectedIndex
