@@ -21,7 +21,7 @@ Partial Public Class frmEventWaiter
 #Region "Variables"
     Private pobjQWApp As QuoteWerks.Application
     Private pobjHITQW As hit.QW.Application
-    Private pobjUM As New UserMessaging
+    Private pobjUM As New hit.Shared.Response.UserMessaging
     Private pobjConfMain As hit.Shared.Config.Settings
     Private pblnSuppressOkayMessage As Boolean = False
     Private pblnSuppressWarningMessage As Boolean = False

@@ -19,7 +19,7 @@ Module modMain
     Private psQWDocumentType As String             'DocType from QW Setting/Document Type
     Private psQWDocumentStatus As String           'QW Status for DocType
     Private psSageDocumentType As String
-    Private um As New UserMessaging
+    Private um As New hit.Shared.Response.UserMessaging
 
 
     ''' <summary>
