@@ -267,6 +267,7 @@ Public Class frmProductWizard
                   ' case in QuoteWerks.
                   objSupplier.CompanyAccount = objSupplier.CompanyAccount.ToUpper
                   blnVendorSearchOK = pobjSDO.CheckSupplierAccount(objSupplier.CompanyAccount)
+                  blnFound = Not blnVendorSearchOK
                 End If
                 If Not blnVendorSearchOK And pobjSetup.SupplierAccRefInQW Then
                   strMessage = "The specified Supplier Account Reference '" & IIf(String.IsNullOrEmpty(objSupplier.CompanyAccount), "[Blank]", objSupplier.CompanyAccount) & "' could not be found in the Sage Accounts." & vbNewLine & _

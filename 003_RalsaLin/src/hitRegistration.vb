@@ -321,3 +321,15 @@ Public Class hitRegistration
     End Sub
 
 End Class
+
+''' <summary>
+''' What identifies the machine for its registration: the BIOS serial, the disk volume serial, the
+''' processor's unique ID, or the whole system (no single identifier).
+''' </summary>
+<System.Runtime.InteropServices.ComVisible(False)> _
+Public Enum hitRegistrationType
+    System
+    BIOS
+    HDD
+    Processor
+End Enum
