@@ -213,7 +213,7 @@ Public Class frmStockAdj
             tblLineItems.Columns.Add(strDate)
             tblLineItems.Columns.Add(strQuantity)
             tblLineItems.Columns.Add(strCost)
-            tblLineItems.Columns.Add("Create")
+            tblLineItems.Columns.Add("Create", GetType(Boolean))
 
             ' The DataTable columns were added in the same order as the designer grid columns
             ' (Code, Details, Ref, AdjDate, Quantity, Cost, Create). Each grid column is renamed
@@ -373,8 +373,7 @@ Public Class frmStockAdj
                     Dim sngCost As Single
 
                     For Each rowLineItem As DataGridViewRow In dgvProducts.Rows
-                        ' The Create cell holds "True" or "False" text from the DataTable, and
-                        ' CBool reads either.
+                        ' The Create cell holds True or False from the DataTable.
                         If CBool(rowLineItem.Cells("Create").Value) Then
                             intLines += 1
 

@@ -6,7 +6,8 @@
 ' Sales.xml), one <Record> element a record and one attribute a field:
 '   <Records><Record ACCOUNT_REF="A001" NAME="Acme Ltd"/></Records>
 ' Users.xml holds the logons (LOGON, PASSWORD) the workspace accepts. Values are kept as text:
-' dates as yyyy-MM-dd, numbers in the invariant culture.
+' dates as yyyy-MM-dd, numbers in the invariant culture. A stock transaction posted through
+' StockTran (StockTran.xml) changes the product's QTY_IN_STOCK in Stock.xml, as Sage does.
 Imports System.Globalization
 Imports System.IO
 Imports System.Xml
@@ -209,6 +210,7 @@ Namespace SageDataObjects
         ''' <summary>Writes the new record, or the edited current one, to the ledger file.</summary>
         Public Function Update() As Boolean
             If m_isNew Then
+                If Path.GetFileNameWithoutExtension(m_file) = "StockTran" AndAlso Not PostStockTran() Then Return False
                 Rows.Add(New Dictionary(Of String, String)(m_buffer))
             ElseIf Not IsEOF Then
                 Rows(m_pos) = New Dictionary(Of String, String)(m_buffer)
@@ -218,6 +220,18 @@ Namespace SageDataObjects
             Save()
             Position(If(m_isNew, Rows.Count - 1, m_pos))
             Return True
+        End Function
+
+        ''' <summary>
+        ''' Posts the new stock transaction to its product: an adjustment in (TYPE 1) adds QUANTITY
+        ''' to QTY_IN_STOCK. False when the stock ledger has no such product.
+        ''' </summary>
+        Private Function PostStockTran() As Boolean
+            If GetValue("TYPE") <> "1" Then Throw New NotSupportedException("Only adjustments in (TYPE 1) are posted.")
+            Dim stock As New SdoRecord(Path.GetDirectoryName(m_file), "Stock")
+            If Not stock.FindFirst("STOCK_CODE", GetValue("STOCK_CODE")) Then Return False
+            stock.SetValue("QTY_IN_STOCK", Val(stock.GetValue("QTY_IN_STOCK")) + Val(GetValue("QUANTITY")))
+            Return stock.Update()
         End Function
 
         Private Sub Save()

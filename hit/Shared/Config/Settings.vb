@@ -110,6 +110,90 @@ Namespace [Shared].Config
 
 #Region "Stock adjustments"
 
+        Public ReadOnly Property ProductStockAdjCode As String
+            Get
+                Return GetOption("ProductStockAdjCode")
+            End Get
+        End Property
+
+        Public ReadOnly Property ProductStockAdjDetails As String
+            Get
+                Return GetOption("ProductStockAdjDetails")
+            End Get
+        End Property
+
+        Public ReadOnly Property ProductStockAdjRef As String
+            Get
+                Return GetOption("ProductStockAdjRef")
+            End Get
+        End Property
+
+        Public ReadOnly Property ProductStockAdjDate As String
+            Get
+                Return GetOption("ProductStockAdjDate")
+            End Get
+        End Property
+
+        Public ReadOnly Property ProductStockAdjQuantity As String
+            Get
+                Return GetOption("ProductStockAdjQuantity")
+            End Get
+        End Property
+
+        Public ReadOnly Property ProductStockAdjMultiplyGroup As Boolean
+            Get
+                Return Flag("ProductStockAdjMultiplyGroup")
+            End Get
+        End Property
+
+        Public ReadOnly Property ProductStockAdjMultiplyUoP As Boolean
+            Get
+                Return Flag("ProductStockAdjMultiplyUoP")
+            End Get
+        End Property
+
+        Public ReadOnly Property ProductStockAdjCost As String
+            Get
+                Return GetOption("ProductStockAdjCost")
+            End Get
+        End Property
+
+        Public ReadOnly Property ProductStockAdjZeroQuantity As Boolean
+            Get
+                Return Flag("ProductStockAdjZeroQuantity")
+            End Get
+        End Property
+
+        Public ReadOnly Property ProductStockAdjZeroCost As Boolean
+            Get
+                Return Flag("ProductStockAdjZeroCost")
+            End Get
+        End Property
+
+        Public ReadOnly Property ProductStockAdjExclude As Boolean
+            Get
+                Return Flag("ProductStockAdjExclude")
+            End Get
+        End Property
+
+        Public ReadOnly Property ProductStockAdjDontPrint As Boolean
+            Get
+                Return Flag("ProductStockAdjDontPrint")
+            End Get
+        End Property
+
+        Public ReadOnly Property ProductStockAdjQuantityDPs As Integer
+            Get
+                Return Number("ProductStockAdjQuantityDPs")
+            End Get
+        End Property
+
+        Public ReadOnly Property ProductStockAdjCostDPs As Integer
+            Get
+                Return Number("ProductStockAdjCostDPs")
+            End Get
+        End Property
+
 #End Region
 
 #Region "Product wizard"
