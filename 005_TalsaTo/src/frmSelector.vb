@@ -59,6 +59,12 @@ Public Class frmSelector
     End Property
 
 
+    ''' <summary>The entries are suppliers, as the messages say; False for other entries.</summary>
+    Public Property IsSupplierSelect As Boolean = True
+
+    ''' <summary>False when OK may take one ticked entry only.</summary>
+    Public Property AllowMultiSelect As Boolean = True
+
     Private Sub Form1_Load(sender As Object, e As System.EventArgs) Handles Me.Load
         Dim objDataTable As DataTable
         Dim objDataRow As DataRow
@@ -197,7 +203,9 @@ Public Class frmSelector
 
         Next
 
-        If bAnySelected Then
+        If bAnySelected And Not AllowMultiSelect And m_arySelected.Count(Function(b) b) > 1 Then
+            ErrorMessage("Only one entry may be selected, please select one.")
+        ElseIf bAnySelected Then
             m_blnCancelled = False
             Hide()
         Else
@@ -211,7 +219,7 @@ Public Class frmSelector
                     Hide()
                 End If
             Else
-                strMessage = "No suppliers have been selected, please select the relevant supplier(s)"
+                strMessage = If(IsSupplierSelect, "No suppliers have been selected, please select the relevant supplier(s)", "Nothing has been selected, please select an entry.")
                 ErrorMessage(strMessage)
             End If
         End If

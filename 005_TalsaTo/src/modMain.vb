@@ -29,32 +29,10 @@ Module modMain
     ''' </summary>
     Sub Main(ByVal cmdArgs() As String)
 
-        Dim sTmp As String
-        Dim QWapp As Application
-        Dim SDO As yaSDO
-        Dim DocInt As hit.Document.Document
-        Dim confMain As Settings
-        Dim confDoc As Settings
         Dim prgbar As frmProgress
         Dim sCheckDocNo As String
-        Dim blnUseAlternatePriceFields As Boolean
-        Dim sSageSalesDocRef, sSagePurchaseDocRef As String
         Dim oRego As QWlicense
         Dim oAppReg As hit.Shared.Registration.Control
-        Dim bSageLoggedOn As Boolean
-
-        'Sales Document transfer options
-        Dim bStopExcludeLines, bStopDontPrintLines, bTransferComments As Boolean
-        Dim bTransferGroupHeaders, bTransferSubTotals, bTransferRunningSubTotals As Boolean
-        Dim bTransferZeroQuantity, bTransferZeroPrice, bOverrideDescription, bOverrideCost As Boolean
-
-        'Purchase Document transfer options
-        Dim bPOStopExcludeLines, bPOStopDontPrintLines As Boolean
-        Dim bPOTransferCharges, bPOTransferDiscounts, bPOTransferComments As Boolean
-        Dim bPOTransferGroupHeaders, bPOTransferSubTotals, bPOTransferRunningSubTotals As Boolean
-        Dim bPOTransferZeroQuantity, bPOTransferZeroPrice As Boolean
-
-        Dim blnSuppressValidationCheckOverridePrice, blnSuppressValidationCheckOverrideCost As Boolean
 
         Try
 
@@ -62,18 +40,8 @@ Module modMain
             oRego = New QWlicense
             oAppReg = Nothing
             prgbar = Nothing
-            QWapp = Nothing
-            SDO = Nothing
-            DocInt = Nothing
-            confMain = Nothing
-            confDoc = Nothing
             Dim blnStartUpOK As Boolean = True
-            bSageLoggedOn = False
             sCheckDocNo = ""
-            sTmp = ""
-            sSagePurchaseDocRef = ""
-            sSageSalesDocRef = ""
-            blnUseAlternatePriceFields = False
 
             'Show the progress bar
             Dim sMyProcess As String = "TalsaTo-Sage200"
@@ -111,6 +79,56 @@ Module modMain
                 End If
             End If
 
+            Transfer(sCheckDocNo, blnStartUpOK, prgbar)
+
+        Catch ex As Exception
+            um.FatalErrorMessage("An error occurred running the " & My.Application.Info.ProductName & " utility:" & vbCrLf & vbCrLf & ex.Message)
+        End Try
+
+    End Sub
+
+    ''' <summary>
+    ''' Main's steps behind the licence check, in order, each only while blnStartUpOK is still True:
+    ''' the document's checks, the Sage 200 logon, loading the document and the Sage information, the
+    ''' prompts, creating the Sage 200 document(s) and Complete.
+    ''' </summary>
+    Friend Sub Transfer(ByVal sCheckDocNo As String, ByVal blnStartUpOK As Boolean, ByVal prgbar As frmProgress)
+
+        Dim sTmp As String
+        Dim QWapp As Application
+        Dim SDO As yaSDO
+        Dim DocInt As hit.Document.Document
+        Dim confMain As Settings
+        Dim confDoc As Settings
+        Dim blnUseAlternatePriceFields As Boolean
+        Dim sSageSalesDocRef, sSagePurchaseDocRef As String
+        Dim bSageLoggedOn As Boolean
+
+        'Sales Document transfer options
+        Dim bStopExcludeLines, bStopDontPrintLines, bTransferComments As Boolean
+        Dim bTransferGroupHeaders, bTransferSubTotals, bTransferRunningSubTotals As Boolean
+        Dim bTransferZeroQuantity, bTransferZeroPrice, bOverrideDescription, bOverrideCost As Boolean
+
+        'Purchase Document transfer options
+        Dim bPOStopExcludeLines, bPOStopDontPrintLines As Boolean
+        Dim bPOTransferCharges, bPOTransferDiscounts, bPOTransferComments As Boolean
+        Dim bPOTransferGroupHeaders, bPOTransferSubTotals, bPOTransferRunningSubTotals As Boolean
+        Dim bPOTransferZeroQuantity, bPOTransferZeroPrice As Boolean
+
+        Dim blnSuppressValidationCheckOverridePrice, blnSuppressValidationCheckOverrideCost As Boolean
+
+        Try
+
+            QWapp = Nothing
+            SDO = Nothing
+            DocInt = Nothing
+            confMain = Nothing
+            confDoc = Nothing
+            bSageLoggedOn = False
+            sTmp = ""
+            sSagePurchaseDocRef = ""
+            sSageSalesDocRef = ""
+            blnUseAlternatePriceFields = False
 
             'Set the pointer to the active QuoteWerks Application
             If blnStartUpOK Then
@@ -552,9 +570,9 @@ Module modMain
                         End If
 
                         sTmp = String.Format("You are about to delete the Line Items from Sage Sales Order '{1}' and replace them with the Line Items from the current QuoteWerks Document{0}{0}Do you want to continue?", vbCrLf, sCheckSaleDoc)
-                        ' Any answer other than Yes leaves the Select without calling
-                        ' SalesOrderLineUpdate.
-                        If um.YesNoMessage(sTmp) <> MsgBoxResult.Yes Then Exit Select
+                        ' Any answer other than Yes stops the run without calling
+                        ' SalesOrderLineUpdate, so the QuoteWerks document is not completed.
+                        If um.YesNoMessage(sTmp) <> MsgBoxResult.Yes Then blnStartUpOK = False : Exit Select
 
                         blnStartUpOK = SDO.SalesOrderLineUpdate(sCheckSaleDoc, DocInt, bChangeSign,
                                             bStopExcludeLines, bStopDontPrintLines, bTransferComments, bTransferGroupHeaders, bTransferSubTotals, bTransferRunningSubTotals, bTransferZeroQuantity, bTransferZeroPrice, bOverrideDescription, blnSuppressValidationCheckOverridePrice, blnSuppressValidationCheckOverrideCost,
@@ -999,18 +1017,18 @@ Module modMain
 
                     frm.SetMessageText(sIncProgText & vbCrLf & "    - Product Suppliers Info from QuoteWerks...")
 
-                    Dim oQWDB As New hit.QuoteWerks.Database(confMain.GetOption("QWEdition"), CBool(confMain.GetOption("QWRehosted")), confMain.GetOption("QWServerName"), confMain.GetOption("QWLogon"), confMain.GetOption("QWPassword"), confMain.GetOption("QWDatabaseName"), confMain.GetOption("QWDatabaseOwner"), -1)
+                    Dim oQWDB As New hitQWDBFunction(confMain.GetOption("QWEdition"), CBool(confMain.GetOption("QWRehosted")), confMain.GetOption("QWServerName"), confMain.GetOption("QWLogon"), confMain.GetOption("QWPassword"), confMain.GetOption("QWDatabaseName"), confMain.GetOption("QWDatabaseOwner"))
                     ' These options are used as implicit Booleans and must hold "True" or "False".
                     If confMain.GetOption("SageSuppAddressInSage") Then
                         If confMain.GetOption("SageSuppAccountInQW") Then
                             'Get the supplier account ref from QW
                             frm.SetMessageText(sIncProgText & vbCrLf & "    - Products Suppliers Acc Ref in QuoteWerks...")
-                            oContact.CompanyID = oQWDB.GetSupplierDetail(doc.Vendors(i), confMain.GetOption("SageSuppAccountQWField"))
+                            oContact.CompanyID = oQWDB.GetSupplierAccount(doc.Vendors(i), confMain.GetOption("SageSuppAccountQWField"))
                             If oContact.CompanyID = "" Then
                                 'Continue to look for the Account using the first 'n' characters
                                 If CInt(confMain.GetOption("SuppNCharacterFind")) < 30 Then
                                     frm.SetMessageText(sIncProgText & vbCrLf & "    - Product Suppliers Acc Ref sequential 'n' character search in QuoteWerks...")
-                                    oContact.CompanyID = oQWDB.GetSupplierDetail(doc.Vendors(i), confMain.GetOption("SageSuppAccountQWField"), confMain.GetOption("SuppNCharacterFind"))
+                                    oContact.CompanyID = oQWDB.GetSupplierAccount(doc.Vendors(i), confMain.GetOption("SageSuppAccountQWField"), confMain.GetOption("SuppNCharacterFind"))
                                 End If
                             Else
                                 oContact.CompanyName = doc.Vendors(i)

@@ -91,8 +91,8 @@ Namespace Document
         Public ReadOnly Property CustomerPO As String
         ''' <summary>The document's exchange rate; -1 when it gives none.</summary>
         Public Property ExchangeRate As Double
-        ''' <summary>The Sage sales document's number; -1 until one is created.</summary>
-        Public Property SageSalesDocNo As Integer = -1
+        ''' <summary>The Sage sales document's number; "TBA" until one is created.</summary>
+        Public Property SageSalesDocNo As String = "TBA"
 
         Public ReadOnly Property ContactSoldAddress As Contact
         Public ReadOnly Property ContactDelAddress As Contact

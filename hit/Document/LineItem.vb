@@ -70,7 +70,8 @@ Namespace Document
         ''' <summary>The line's number on the document, from 1.</summary>
         Public ReadOnly Property LineNumber As Integer
         Public ReadOnly Property LineType As hitLineType
-        Public ReadOnly Property CodeSales As String
+        ''' <summary>The code; in Sage's form, or its default, once checked against Sage.</summary>
+        Public Property CodeSales As String
         Public ReadOnly Property CodePurchase As String
         Public Property ShortNameSales As String
         Public Property LongNameSales As String
