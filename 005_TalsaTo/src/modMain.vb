@@ -1309,8 +1309,8 @@ Module modMain
 
     ''' <summary>
     ''' Creates one purchase order per vendor whose aryCreate flag is set, appending each number to
-    ''' sPOs. It returns False only when an exception is raised; a failed supplier is reported here
-    ''' and the function still returns True.
+    ''' sPOs. It returns False when an exception is raised or the first order fails, so that nothing
+    ''' else is created; a later failed supplier is reported here and the function still returns True.
     ''' </summary>
     Private Function CreatePPOs(ByRef doc As hit.Document.Document, ByRef oSage As yaSDO, ByRef sPOs As String, ByRef bChangeSign As Boolean, ByRef bStopExcludeLines As Boolean, ByRef bStopDontPrintLines As Boolean, ByRef bTransferComments As Boolean, ByRef bTransferGroupHeaders As Boolean, ByRef bTransferSubTotals As Boolean, ByRef bTransferRunningSubTotals As Boolean, ByRef bTransferZeroQuantity As Boolean, ByRef bTransferZeroPrice As Boolean, ByRef bTransferCharges As Boolean, ByRef bTransferDiscounts As Boolean, ByRef bOverrideDeliveryAddress As Boolean, ByRef bOverrideDescription As Boolean, ByRef bOverrideCost As Boolean, ByRef sPreferredWarehouse As String, ByRef bOverideTax As Boolean, ByRef aryCreate() As Boolean, ByRef blnUseAlternatePriceFields As Boolean, ByRef blnIgnoreSupplierOverLimit As Boolean, ByRef blnDocumentOnHold As Boolean, ByRef blnPODeliveryAddress As Boolean) As Boolean
         Dim bRet As Boolean
@@ -1338,8 +1338,8 @@ Module modMain
                             um.ErrorMessage("Creating the Product Purchase Order for " & doc.Vendors(i) & " failed." & vbCrLf & vbCrLf & "Other Product Purchase Order Documents have already been created using the QuoteWerks Document. Please manually create the Purchase Order for " & doc.Vendors(i) & ".")
                         Else
                             um.ErrorMessage("Creating the Product Purchase Order for " & doc.Vendors(i) & " failed. No Documents have been created in Sage 200 using this QuoteWerks Document. Exiting process without creating Documents in Sage 200." & vbCrLf & vbCrLf & "Please check the QuoteWerks Document and try again.")
-                            'Abort the remaining loop if a fail occurred but no order was created
-                            Exit For
+                            'Abort the process if a fail occurred but no order was created
+                            Exit Try
                         End If
                     End If
                 End If

@@ -366,8 +366,9 @@ Namespace Sage200
                     sale.RemoveLines()
                 End If
 
-                ' Amounts are converted to the document's currency and signed.
-                Dim dRate As Double = If(bUseAlternatePriceFields, 1, Val(sale("ExchangeRate"))) * If(bChangeSign, -1, 1)
+                ' Prices are converted to the document's currency; amounts are signed.
+                Dim dSign As Double = If(bChangeSign, -1, 1)
+                Dim dRate As Double = If(bUseAlternatePriceFields, 1, Val(sale("ExchangeRate"))) * dSign
                 Dim stock As Api.Table = m_company.Table("StockItems")
                 Dim charges As Api.Table = m_company.Table("Charges")
                 Dim filter As New LineFilter With {.Exclude = bTransferExcludeLines, .DontPrint = bTransferDontPrintLines, .Comments = bTransferComments, .GroupHeaders = bTransferGroupHeaders,
@@ -398,7 +399,7 @@ Namespace Sage200
                         dNet = Math.Round(line.NetPrice * dRate, 2)
                     End If
                     row("NetValue") = dNet
-                    row("UnitCost") = Math.Round(If(bStock AndAlso Not (bOverrideCost AndAlso CanOverrideSOPCosts), Val(item("CostPrice")), CDbl(line.UnitCost)), 4)
+                    row("UnitCost") = Math.Round(If(bStock AndAlso Not (bOverrideCost AndAlso CanOverrideSOPCosts), Val(item("CostPrice")), CDbl(line.UnitCost)) * dSign, 4)
                     Dim sTaxCode As String = If(bTaxFromCustomer, CStr(customer("TaxCode")), If(bTaxFromDocument OrElse item Is Nothing, line.TaxCode, CStr(item("TaxCode"))))
                     row("TaxCode") = sTaxCode
                     row("TaxValue") = Math.Round(dNet * TaxRate(sTaxCode) / 100, 2)
