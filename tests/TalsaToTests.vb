@@ -203,7 +203,7 @@ Public Class TalsaToTests
         Assert.Equal({"NORT001", "DOCK001"}, orders.Select(Function(o) o.@SupplierReference))
         Assert.Equal({"Standard LAP-100 LAP-100 from QuoteWerks 900 180", "Standard MON-240 MON-240 from QuoteWerks 480 96"}, Lines(orders(0)))
         Assert.Equal({"Standard DOCK-USB DOCK-USB from QuoteWerks 95 19"}, Lines(orders(1)))
-        Assert.Equal("V-LAP-100", orders(0).Element("Line").@SupplierCode)
+        Assert.Equal({"V-LAP-100", "Main"}, {orders(0).Element("Line").@SupplierCode, orders(0).Element("Line").@Warehouse})
         Assert.Equal("Harbour Engineering Ltd", orders(0).@DeliveryName)
         Assert.Empty(Records("SalesOrders"))
         Assert.Equal("0000000001, 0000000002", QuoteWerksValue("CustomText04"))

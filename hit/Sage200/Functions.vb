@@ -413,8 +413,8 @@ Namespace Sage200
                     row("DespatchNoteComment") = line.SpareText02
                     SetAnalysis(row, line.SalesNotes01, line.SalesNotes02, line.SalesNotes03, line.SalesNotes04, line.SalesNotes05, line.SalesNotes06)
                     If bStock Then
-                        Dim sWarehouse As String = If({line.Warehouse, sPreferredWarehouse, doc.SupplyFromWarehouse}.FirstOrDefault(Function(w) Not String.IsNullOrEmpty(w)), "")
-                        Dim holding As Api.Record = holdings.Find("Code", "=", item("Code")).FirstOrDefault(Function(h) sWarehouse = "" OrElse String.Compare(CStr(h("Warehouse")), sWarehouse, True) = 0)
+                        Dim sWarehouse As String = WarehouseOf(line, sPreferredWarehouse, doc)
+                        Dim holding As Api.Record = HoldingOf(holdings, CStr(item("Code")), sWarehouse)
                         If holding Is Nothing Then
                             If Not bSuppressItemNotAvailable Then Throw New ApplicationException("The item '" & CStr(item("Code")) & "' is not available in the warehouse '" & sWarehouse & "'.")
                         Else
@@ -463,6 +463,8 @@ Namespace Sage200
         ''' - only the vendor's product lines go, and its charge and discount lines (bTransferCharges,
         '''   bTransferDiscounts) or those of no vendor; text lines go on every order;
         ''' - bTaxFromSupplier: every line takes the supplier's tax code, else the QuoteWerks line's;
+        ''' - a stock line goes to the line's, the preferred or the document's warehouse, else to the
+        '''   first holding the item;
         ''' - the delivery address is the document's PO delivery address text (bPODeliveryAddress,
         '''   one line a field: name, address 1 to 3, city, county, post code), else its sales
         '''   delivery address (bOverrideDeliveryAddress), else its purchase delivery address;
@@ -499,6 +501,7 @@ Namespace Sage200
 
                 Dim dRate As Double = If(bUseAlternatePriceFields, 1, Val(order("ExchangeRate"))) * If(bChangeSign, -1, 1)
                 Dim stock As Api.Table = m_company.Table("StockItems")
+                Dim holdings As Api.Table = m_company.Table("WarehouseItems")
                 Dim dTotal As Double = 0
                 Dim filter As New LineFilter With {.Exclude = bTransferExcludeLines, .DontPrint = bTransferDontPrintLines, .Comments = bTransferComments, .GroupHeaders = bTransferGroupHeaders,
                     .SubTotals = bTransferSubTotals, .RunningSubTotals = bTransferRunningSubTotals, .Charges = bTransferCharges, .Discounts = bTransferDiscounts, .ZeroQuantity = bTransferZeroQuantity, .ZeroPrice = bTransferZeroPrice}
@@ -531,7 +534,11 @@ Namespace Sage200
                     row("TaxCode") = sTaxCode
                     row("TaxValue") = Math.Round(dNet * TaxRate(sTaxCode) / 100, 2)
                     dTotal += dNet + Math.Round(dNet * TaxRate(sTaxCode) / 100, 2)
-                    If item IsNot Nothing Then row("Warehouse") = If({line.Warehouse, sPreferredWarehouse, doc.SupplyFromWarehouse}.FirstOrDefault(Function(w) Not String.IsNullOrEmpty(w)), "")
+                    If item IsNot Nothing Then
+                        Dim sWarehouse As String = WarehouseOf(line, sPreferredWarehouse, doc)
+                        If sWarehouse = "" Then sWarehouse = CStr(HoldingOf(holdings, CStr(item("Code")), "")?.Item("Warehouse"))
+                        If sWarehouse <> "" Then row("Warehouse") = sWarehouse
+                    End If
                     If line.RequestedDate <> Date.MinValue Then row("RequestedDate") = line.RequestedDate
                     If line.PromisedDate <> Date.MinValue Then row("PromisedDate") = line.PromisedDate
                     row("PickingListComment") = line.SpareText03
@@ -590,6 +597,16 @@ Namespace Sage200
             If dDocumentRate = -1 OrElse dDocumentRate = dRate Then Return dRate
             If Not bSuppressError Then Throw New ApplicationException("The exchange rate on the QuoteWerks Document (" & dDocumentRate & ") is not the Sage 200 rate for " & sCurrency & " (" & dRate & ").")
             Return dDocumentRate
+        End Function
+
+        ''' <summary>The warehouse of a line's stock: its own, the preferred or the document's; "" for any.</summary>
+        Private Shared Function WarehouseOf(ByVal line As LineItem, ByVal sPreferredWarehouse As String, ByVal doc As Document.Document) As String
+            Return If({line.Warehouse, sPreferredWarehouse, doc.SupplyFromWarehouse}.FirstOrDefault(Function(w) Not String.IsNullOrEmpty(w)), "")
+        End Function
+
+        ''' <summary>The item's holding in the warehouse; for "" in the first warehouse that holds it.</summary>
+        Private Shared Function HoldingOf(ByVal holdings As Api.Table, ByVal sCode As String, ByVal sWarehouse As String) As Api.Record
+            Return holdings.Find("Code", "=", sCode).FirstOrDefault(Function(h) sWarehouse = "" OrElse String.Compare(CStr(h("Warehouse")), sWarehouse, True) = 0)
         End Function
 
         ''' <summary>The rate of the tax code, a percentage.</summary>
