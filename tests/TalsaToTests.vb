@@ -210,6 +210,23 @@ Public Class TalsaToTests
         Assert.Null(QuoteWerksValue("CustomText03"))
     End Sub
 
+    <Fact>
+    Public Sub ASuppliersAccountComesFromTheQuoteWerksVendorsDatabase()
+        SetOption("SageSuppAccountInQW", "True")
+        SetOption("VendorSelect", "False")
+        Directory.CreateDirectory(QuoteWerksFolder)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "standin", "QuoteWerks", "Vendors.mdb"), DataPath("QuoteWerks\Vendors.mdb"))
+        Using con As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & DataPath("QuoteWerks\Vendors.mdb"))
+            con.Open()
+            Call New Mono.Data.Sqlite.SqliteCommand("INSERT INTO Vendors (Name, AccountNumber) VALUES ('Cables', 'CABL001')", con).ExecuteNonQuery()
+        End Using
+        OpenDocument(Header.Replace("DocStatus='Accepted'", "DocStatus='Purchase'"), Product("CAB-HDMI", "Cables", "5", "9", "3"))
+        Assert.StartsWith("TalsaTo completed successfully!", Transfer().Single())
+        Dim order As XElement = Records("PurchaseOrders").Single()
+        Assert.Equal("CABL001", order.@SupplierReference)
+        Assert.Equal("Standard CAB-HDMI CAB-HDMI from QuoteWerks 15 3", Lines(order).Single())
+    End Sub
+
     <Theory>
     <InlineData("QUOTE", "Pro Forma", "SalesProformas", "2")>
     <InlineData("INVOICE", "Ready", "SalesInvoices", "0")>
