@@ -3,6 +3,8 @@
 ' no key has licences or registered users, every demo has expired, and adding or removing a user
 ' is refused with a SOAP fault.
 ' Start: mono stubs.exe [prefix], the prefix by default http://127.0.0.1:8731/
+' (mono stubs.exe QuoteWerks <action> [value] instead leaves a request for the running QuoteWerks
+' stand-in: see QuoteWerks\QuoteWerks.vb.)
 Imports System.IO
 Imports System.Net
 Imports System.Text
@@ -17,6 +19,12 @@ Namespace StandIn
         Private Const SoapNs As String = "http://schemas.xmlsoap.org/soap/envelope/"
 
         Public Sub Main(ByVal args() As String)
+            If args.Length > 0 AndAlso args(0) = "QuoteWerks" Then
+                ' Written whole, then moved in place, so that QuoteWerks never reads half a request.
+                File.WriteAllText(QuoteWerks.Application.RequestFile() & ".new", String.Join(" ", args.Skip(1)))
+                File.Move(QuoteWerks.Application.RequestFile() & ".new", QuoteWerks.Application.RequestFile())
+                Return
+            End If
             Dim listener As New HttpListener
             listener.Prefixes.Add(If(args.Length > 0, args(0), DefaultPrefix))
             listener.Start()

@@ -9,7 +9,7 @@ Namespace QuoteWerks
     ''' </summary>
     Public Class Application
 
-        Private m_qwApp As Object
+        Protected m_qwApp As Object
 
         ''' <summary>Connects to the running QuoteWerks; a failure is shown to the user.</summary>
         Public Sub New()

@@ -13,6 +13,14 @@
 ' a name is not a valid XML name ("&Field" is "_x0026_Field"). The install path is the attribute
 ' InstallPath, else the QuoteWerks folder of the data folder. Without a Document element no
 ' document is open.
+' QuoteWerks' events are raised when the stand-in does what raises them (Perform below): Save
+' (DocumentSave, DoAction "CallMenuFileSave"), Print (a copy of the document in
+' QuoteWerks\Printed\<DocNo>.xml), Preview, Convert <DocType>, Delete, Rename <DocName>, New,
+' Open <file holding a Document element>, Contact <SoldToCompany>, Shipping <ShipVia> and Exit
+' (AfterAppExit; the file stays). A Before event's handler can cancel the action. From outside
+' the program, "mono stubs.exe QuoteWerks <action> [value]" leaves the request in
+' QuoteWerks\Request.txt (one at a time); the instance that GetObject handed to a running program
+' takes it within a second and performs it on that program's thread.
 Imports System.IO
 Imports System.Xml
 
@@ -49,6 +57,104 @@ Namespace QuoteWerks
 
         Friend Shared Sub SetValue(ByVal element As XElement, ByVal sName As String, ByVal oValue As Object)
             element.SetAttributeValue(XmlConvert.EncodeLocalName(sName), CStr(oValue))
+        End Sub
+
+        Public Event AfterContactSelection(ByVal iType As Short)
+        Public Event AfterConvertDocument(ByRef iResult As Short)
+        Public Event AfterDeleteDocument(ByVal DocID As Integer, ByVal iResult As Short)
+        Public Event AfterNewDocument(ByVal iSource As Short)
+        Public Event AfterOpenDocument()
+        Public Event AfterRenameDocument(ByRef iResult As Short)
+        Public Event AfterSaveDocument(ByVal iResult As Short)
+        Public Event AfterShippingSelection(ByVal iResult As Short)
+        Public Event BeforeContactSelection(ByVal iType As Short, ByRef iSource As Short)
+        Public Event BeforeConvertDocument(ByRef iDestinationType As Short, ByRef bCancel As Boolean)
+        Public Event BeforeDeleteDocument(ByVal iSource As Short, ByVal lDocID As Integer, ByRef bCancel As Boolean)
+        Public Event BeforePreviewAction(ByVal iAction As Short, ByVal sReference As String, ByVal iSource As Short, ByVal iLayoutType As Short, ByVal sLayoutFileName As String, ByRef bCancel As Boolean)
+        Public Event BeforePrint(ByRef bCancel As Boolean)
+        Public Event BeforePrintDocument(ByVal iPrintMethod As Short, ByVal iLayoutType As Short, ByVal sLayoutFileName As String, ByRef bCancel As Boolean)
+        Public Event BeforeRenameDocument(ByVal sNewDocName As String, ByRef bCancel As Boolean)
+        Public Event BeforeSaveDocument(ByVal iSaveAction As Short, ByRef bCancel As Boolean)
+        Public Event BeforeShippingSelection(ByRef bCancel As Boolean)
+        Public Event AfterAppExit()
+
+        ''' <summary>The document types, numbered as BeforeConvertDocument's destination type.</summary>
+        Private Shared ReadOnly DocTypes() As String = {"QUOTE", "ORDER", "INVOICE"}
+
+        ''' <summary>
+        ''' Performs an action (see the top of the file) between its Before and After events. Returns
+        ''' 0 when done, -1 when cancelled, unknown or needing a document when none is open.
+        ''' </summary>
+        Friend Function Perform(ByVal sRequest As String) As Integer
+            Dim parts() As String = sRequest.Trim().Split(New Char() {" "c}, 2)
+            Dim sValue As String = If(parts.Length > 1, parts(1).Trim(), "")
+            Dim iDocID As Integer = CInt(Val(DocFunctions.GetDocumentHeaderValue("DocID")))
+            Dim iType As Short = CShort(Array.IndexOf(DocTypes, sValue.ToUpper()))
+            Dim bCancel As Boolean, iSource As Short = 0, iResult As Short = 0
+            If DocFunctions.GetActiveDocumentIndex() = -1 AndAlso Array.IndexOf({"New", "Open", "Exit"}, parts(0)) = -1 Then Return -1
+            Select Case parts(0)
+                Case "Save" : RaiseEvent BeforeSaveDocument(0, bCancel)
+                Case "Print"
+                    RaiseEvent BeforePrint(bCancel)
+                    If Not bCancel Then RaiseEvent BeforePrintDocument(0, 0, "", bCancel)
+                Case "Preview" : RaiseEvent BeforePreviewAction(0, DocFunctions.GetDocumentHeaderValue("DocNo"), 0, 0, "", bCancel)
+                Case "Convert" : RaiseEvent BeforeConvertDocument(iType, bCancel)
+                Case "Delete" : RaiseEvent BeforeDeleteDocument(0, iDocID, bCancel)
+                Case "Rename" : RaiseEvent BeforeRenameDocument(sValue, bCancel)
+                Case "Contact" : RaiseEvent BeforeContactSelection(0, iSource)
+                Case "Shipping" : RaiseEvent BeforeShippingSelection(bCancel)
+                Case "New", "Open", "Exit"
+                Case Else : Return -1
+            End Select
+            If bCancel Then Return -1
+            ' Read after the Before events, whose handlers may have changed the document.
+            Dim root As XElement = Load()
+            Dim doc As XElement = root.Element("Document")
+            Select Case parts(0)
+                Case "Save" : SetValue(doc, "Changed", False)
+                Case "Print" : doc.Save(StandIn.DataFolder.PathOf("QuoteWerks", "Printed", Value(doc, "DocNo") & ".xml"))
+                Case "Convert" : SetValue(doc, "DocType", sValue.ToUpper())
+                Case "Rename" : SetValue(doc, "DocName", sValue)
+                Case "Contact" : SetValue(doc, "SoldToCompany", sValue)
+                Case "Shipping" : SetValue(doc, "ShipVia", sValue)
+                Case "Delete", "New", "Open" : If doc IsNot Nothing Then doc.Remove()
+            End Select
+            If parts(0) = "New" Then root.Add(New XElement("Document", New XAttribute("DocType", "QUOTE"), New XAttribute("Changed", "False")))
+            If parts(0) = "Open" Then root.Add(XElement.Load(sValue))
+            Save(root)
+            Select Case parts(0)
+                Case "Save" : RaiseEvent AfterSaveDocument(0)
+                Case "Convert" : RaiseEvent AfterConvertDocument(iResult)
+                Case "Delete" : RaiseEvent AfterDeleteDocument(iDocID, 0)
+                Case "Rename" : RaiseEvent AfterRenameDocument(iResult)
+                Case "Contact" : RaiseEvent AfterContactSelection(0)
+                Case "Shipping" : RaiseEvent AfterShippingSelection(0)
+                Case "New" : RaiseEvent AfterNewDocument(0)
+                Case "Open" : RaiseEvent AfterOpenDocument()
+                Case "Exit" : RaiseEvent AfterAppExit()
+            End Select
+            Return 0
+        End Function
+
+        Public Shared Function RequestFile() As String
+            Return StandIn.DataFolder.PathOf("QuoteWerks", "Request.txt")
+        End Function
+
+        Private m_requests As Threading.Timer
+        Private m_context As Threading.SynchronizationContext
+
+        ''' <summary>From now on takes the requests left in RequestFile, on the calling thread.</summary>
+        Friend Sub TakeRequests()
+            If m_requests IsNot Nothing OrElse Threading.SynchronizationContext.Current Is Nothing Then Return
+            m_context = Threading.SynchronizationContext.Current
+            m_requests = New Threading.Timer(AddressOf TakeRequest, Nothing, 500, 500)
+        End Sub
+
+        Private Sub TakeRequest(ByVal state As Object)
+            If Not File.Exists(RequestFile()) Then Return
+            Dim sRequest As String = File.ReadAllText(RequestFile())
+            File.Delete(RequestFile())
+            m_context.Post(Sub(r) Perform(CStr(r)), sRequest)
         End Sub
 
         Public ReadOnly Property DocFunctions As New DocFunctions(Me)
@@ -134,14 +240,9 @@ Namespace QuoteWerks
             End Get
         End Property
 
-        ''' <summary>Returns 0 when saved, -1 when no document is open.</summary>
+        ''' <summary>Returns 0 when saved, -1 when no document is open or the save was cancelled.</summary>
         Public Function DocumentSave() As Integer
-            Dim root As XElement = m_app.Load()
-            Dim doc As XElement = root.Element("Document")
-            If doc Is Nothing Then Return -1
-            Application.SetValue(doc, "Changed", False)
-            m_app.Save(root)
-            Return 0
+            Return m_app.Perform("Save")
         End Function
     End Class
 
