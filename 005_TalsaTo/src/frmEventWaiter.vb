@@ -147,6 +147,41 @@ Partial Public Class frmEventWaiter
 #Region "class functions / methods"
 
     ''' <summary>
+    ''' Connects to the running QuoteWerks, reads the settings and the rules, lists in pobjQWEvents
+    ''' the rules of each event (a rule's Event holds eventEnum names separated by "|") and handles
+    ''' the events that have rules with the QWApp_ handler of the same name, and QuoteWerks' exit.
+    ''' A failure is shown and closes the program.
+    ''' </summary>
+    Private Sub Initialise()
+        Dim intEvent As Integer
+        Dim strEvent As String
+        Dim objEvent As System.Reflection.EventInfo
+
+        Try
+            pobjQWApp = GetObject(, "QuoteWerks.Application")
+            pobjHITQW = New hit.QW.Application
+            pobjConfMain = New hit.Shared.Config.Settings(IIf(String.IsNullOrEmpty(ConfigurationManager.AppSettings("ConfigFileNameMain")), My.Application.Info.DirectoryPath & "\cit_main.xml", ConfigurationManager.AppSettings("ConfigFileNameMain")).ToString)
+            pblnSuppressOkayMessage = (String.Compare(pobjConfMain.GetOption("SuppressOkayMessage"), "True", True) = 0)
+            pblnSuppressWarningMessage = (String.Compare(pobjConfMain.GetOption("SuppressWarningMessage"), "True", True) = 0)
+            pobjRules = New hitRule().readRules(ConfigurationManager.AppSettings("ConfigFileNameValidation"))
+
+            For intEvent = 0 To pcintNumEvents
+                strEvent = [Enum].GetName(GetType(eventEnum), intEvent)
+                pobjQWEvents(intEvent) = Enumerable.Range(0, pobjRules.Length).Where(Function(i) Split(pobjRules(i).QWEvent, "|").Contains(strEvent)).ToArray()
+                If pobjQWEvents(intEvent).Length > 0 Then
+                    objEvent = pobjQWApp.GetType().GetEvent(strEvent)
+                    objEvent.AddEventHandler(pobjQWApp, [Delegate].CreateDelegate(objEvent.EventHandlerType, Me, "QWApp_" & strEvent))
+                End If
+            Next
+            AddHandler pobjQWApp.AfterAppExit, AddressOf QWApp_AfterAppExit
+        Catch ex As Exception
+            pobjUM.FatalErrorMessage("TalsaTo-Workflow could not start:" & vbCrLf & ex.Message & vbCrLf & vbCrLf & "TalsaTo-Workflow will now exit.")
+            ' Closes once Load is over.
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Returns True only when ShowSummary asks to cancel the QuoteWerks action. On an exception the
     ''' function returns False, so the action goes ahead. ShowSummary is skipped in that case, so
     ''' messages logged before the exception stay in the accumulators and appear in the next

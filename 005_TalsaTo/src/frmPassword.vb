@@ -25,13 +25,14 @@ Public Class frmPassword
 
         If String.Compare(Me.txtPassword.Text, strPassword) = 0 Then blnPassed = True
 
-        ' Hiding ends a modal ShowDialog but keeps the form, so the caller can still read Passed.
-        Me.Hide()
+        ' Closing ends the modal ShowDialog (Mono re-enables the other windows only when the dialog
+        ' closes, not when it hides) but keeps the form, so the caller can still read Passed.
+        Me.Close()
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
 
-        Me.Hide()
+        Me.Close()
     End Sub
 
     ReadOnly Property Passed()
