@@ -116,7 +116,8 @@ Public Class RegistrationManagerTests
     Private Sub GiveLicences(ByVal count As Integer)
         Using con As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & IO.Path.Combine(QuoteWerksFolder, "reginfo.lic"))
             con.Open()
-            Dim cmd As New Mono.Data.Sqlite.SqliteCommand("INSERT INTO tblLicenseInfo (LicenseKey, RegistrationKey, LicenseCount) VALUES ('QW-4471-9082', 'CITSAGE', " & count & ")", con)
+            Dim cmd As New Mono.Data.Sqlite.SqliteCommand("INSERT INTO tblLicenseInfo (LicenseKey, RegistrationKey, LicenseCount) VALUES ('QW-4471-9082', 'CITSAGE', @count)", con)
+            cmd.Parameters.AddWithValue("@count", count)
             cmd.ExecuteNonQuery()
         End Using
     End Sub
