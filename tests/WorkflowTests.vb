@@ -125,12 +125,17 @@ Public Class WorkflowTests
         Assert.Equal(FormWindowState.Normal, m_form.WindowState)
         DoubleClickTrayIcon()
         Assert.False(m_form.Visible)
+        DoubleClickTrayIcon()
+        Assert.True(m_form.Visible)
     End Sub
 
     Private Sub DoubleClickTrayIcon()
         Dim tray As NotifyIcon = m_form.TalsaTo_tray
         GetType(NotifyIcon).GetMethod("OnMouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tray, {New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)})
     End Sub
+
+    ''' <summary>Whether the password window last answered showed its Ok and Cancel buttons whole.</summary>
+    Private m_passwordButtonsShown As Boolean
 
     ''' <summary>Answers the password window with this password once it shows.</summary>
     Private Sub AnswerPassword(ByVal password As String)
@@ -139,6 +144,7 @@ Public Class WorkflowTests
                                    Dim passwordForm As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Name = "frmPassword" AndAlso f.Visible)
                                    If passwordForm IsNot Nothing Then
                                        timer.Dispose()
+                                       m_passwordButtonsShown = {"btnOK", "btnCancel"}.All(Function(b) passwordForm.ClientRectangle.Contains(passwordForm.Controls(b).Bounds))
                                        passwordForm.Controls("txtPassword").Text = password
                                        CType(passwordForm.Controls("btnOK"), Button).PerformClick()
                                    End If
@@ -154,6 +160,7 @@ Public Class WorkflowTests
             AnswerPassword("Workflow")
             CType(m_form.Controls("btnClose"), Button).PerformClick()
             Assert.False(m_form.IsDisposed)
+            Assert.True(m_passwordButtonsShown)
             Assert.EndsWith("could not be closed as password verification failed", Assert.Single(boxes.Texts))
             AnswerPassword("workflow")
             Application.DoEvents()

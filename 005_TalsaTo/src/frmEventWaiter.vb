@@ -94,8 +94,8 @@ Partial Public Class frmEventWaiter
 
     End Sub
     Private Sub TalsaTo_tray_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TalsaTo_tray.MouseDoubleClick
-        'on double-click, restore the window
-        If Me.WindowState = FormWindowState.Minimized Then
+        'on double-click, restore the window (a hidden window reads back Normal under Mono)
+        If Me.WindowState = FormWindowState.Minimized OrElse Not Me.Visible Then
             ' Show comes before restoring the state because the Resize handler hides the form
             ' whenever it is minimized.
             Me.Show()

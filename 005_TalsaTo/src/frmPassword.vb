@@ -13,6 +13,8 @@ Public Class frmPassword
 
     Private Sub frmPassword_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.BringToFront()
+        ' Without a control box the client area can come out smaller than designed: grow to the controls.
+        Me.AutoSize = True
         ' Keeps the dialog above the host application's windows.
         Me.TopMost = True
     End Sub
