@@ -253,30 +253,40 @@ Public Class ProductWizardTests
         Assert.True(m_form.Visible)
     End Sub
 
-    <Fact>
-    Public Sub ShowOpensTheRegistrationInformationOfARegistrationType()
-        ' What the constructor reads from WMI for a disk registration (WMI cannot be read under Mono).
-        Dim registration As New hitRegistration
-        SetField(registration, "m_type", hitRegistrationType.HDD)
-        SetField(registration, "m_hddName", "DATA")
-        SetField(registration, "m_hddSerial", "4A1C-09F2")
-        SetField(registration, "m_username", "ann")
-        SetField(registration, "m_computerName", "OFFICE-PC7")
-        GetType(hitRegistration).GetMethod("GetIdentifier", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(registration, {hitRegistrationType.HDD})
-        SetField(registration, "m_seed", GetType(hitRegistration).GetMethod("GetSeed", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(registration, Nothing))
+    ''' <summary>Shows the registration information window of the registration and closes it.</summary>
+    Private Shared Sub ShowAndCheck(ByVal registration As hitRegistration, ByVal check As Action(Of frmRegistrationInfo))
         registration.Show()
         Dim info As frmRegistrationInfo = Application.OpenForms.OfType(Of frmRegistrationInfo).Single()
         Try
-            Assert.Equal("HDD", info.txtType.Text)
-            Assert.Equal("4A1C-09F2annOFFICE-P", info.txtIdentifier.Text)
-            Assert.Equal("EQBYFAJNCUKNLFIOLQVH", info.txtSeed.Text)
-            Assert.Equal("DATA", info.txtHDDName.Text)
-            Assert.Equal("OFFICE-PC7", info.txtComputerName.Text)
-            Assert.Equal("", info.txtSerial.Text)
+            Assert.Equal(registration.Identifier, info.txtIdentifier.Text)
+            Assert.Equal(registration.Seed, info.txtSeed.Text)
+            check(info)
         Finally
             info.btnClose.PerformClick()
         End Try
         Assert.Empty(Application.OpenForms.OfType(Of frmRegistrationInfo))
+    End Sub
+
+    <Fact>
+    Public Sub ARegistrationShowsTheMachinesIdentifiersWithItsIdentifierAndSeed()
+        ' The enclosure's serial and asset tag are too short to identify the machine; the CD drive is no fixed disk.
+        WriteData("Wmi\Instances.xml", "<Instances><Win32_SystemEnclosure SerialNumber=""7XK2Q3J"" SMBIOSAssetTag=""ASSET-0042""/>" &
+                  "<Win32_BIOS SerialNumber=""CZC2438LQT-B1-7781-0032""/>" &
+                  "<Win32_LogicalDisk Name=""C:"" DriveType=""3"" MediaType=""12"" VolumeName=""SYSTEM"" VolumeSerialNumber=""4A1C09F2""/>" &
+                  "<Win32_LogicalDisk Name=""D:"" DriveType=""5"" MediaType=""11"" VolumeName=""MANUALS"" VolumeSerialNumber=""1F2E3D4C""/></Instances>")
+        Dim bios As New hitRegistration(hitRegistrationType.BIOS)
+        Assert.Equal("CZC2438LQT-B1-7781-0", bios.Identifier)
+        Assert.Equal("PPVCEDITBHXVBGHHIBVA", bios.Seed)
+        ShowAndCheck(bios, Sub(info)
+                               Assert.Equal("BIOS", info.txtType.Text)
+                               Assert.Equal({"7XK2Q3J", "ASSET-0042", "CZC2438LQT-B1-7781-0032", ""}, {info.txtSerial.Text, info.txtAssetTag.Text, info.txtSerial2.Text, info.txtHDDSerial.Text})
+                           End Sub)
+        Dim disk As New hitRegistration(hitRegistrationType.HDD)
+        Assert.Equal(Left("4A1C09F2" & Environment.UserName & Environment.MachineName, 20), disk.Identifier)
+        ShowAndCheck(disk, Sub(info)
+                               Assert.Equal("HDD", info.txtType.Text)
+                               Assert.Equal({"SYSTEM", "4A1C09F2", ""}, {info.txtHDDName.Text, info.txtHDDSerial.Text, info.txtSerial2.Text})
+                           End Sub)
     End Sub
 
 End Class
