@@ -70,14 +70,14 @@ Public Class TalsaToTests
     End Function
 
     ''' <summary>
-    ''' The order document: a group header, two Northern Computers products, a comment, a product of
-    ''' no quantity and an excluded one (Cable World), a Don't Print product (Dock Direct) and a
-    ''' percent charge.
+    ''' The order document: a group header, two Northern Computers products (the laptop shipped for
+    ''' 15), a comment, a product of no quantity and an excluded one (Cable World), a Don't Print
+    ''' product (Dock Direct) and a percent charge.
     ''' </summary>
     Private Sub OpenOrder(Optional ByVal sHeader As String = Header)
         OpenDocument(sHeader,
             "LineType='8' Description='Office fit-out'",
-            Product("LAP-100", "Northern Computers Ltd", "2", "650", "450"),
+            Product("LAP-100", "Northern Computers Ltd", "2", "650", "450", "ShippingAmount='15'"),
             Product("MON-240", "Northern Computers Ltd", "4", "170", "120"),
             "LineType='2' Description='Delivered within five working days'",
             Product("CAB-HDMI", "Cable World Ltd", "0", "9", "3"),
@@ -201,30 +201,41 @@ Public Class TalsaToTests
         End Using
         Dim orders As List(Of XElement) = Records("PurchaseOrders")
         Assert.Equal({"NORT001", "DOCK001"}, orders.Select(Function(o) o.@SupplierReference))
-        Assert.Equal({"Standard LAP-100 LAP-100 from QuoteWerks 900 180", "Standard MON-240 MON-240 from QuoteWerks 480 96"}, Lines(orders(0)))
+        ' Each order carries the shipping of its own lines.
+        Assert.Equal({"Standard LAP-100 LAP-100 from QuoteWerks 900 180", "Standard MON-240 MON-240 from QuoteWerks 480 96", "FreeText Carriage 15 3"}, Lines(orders(0)))
         Assert.Equal({"Standard DOCK-USB DOCK-USB from QuoteWerks 95 19"}, Lines(orders(1)))
-        Assert.Equal({"V-LAP-100", "Main"}, {orders(0).Element("Line").@SupplierCode, orders(0).Element("Line").@Warehouse})
+        Assert.Equal({"V-LAP-100", "Main", "5100"}, {orders(0).Element("Line").@SupplierCode, orders(0).Element("Line").@Warehouse, orders(0).Elements("Line").Last().@NominalCode})
         Assert.Equal("Harbour Engineering Ltd", orders(0).@DeliveryName)
         Assert.Empty(Records("SalesOrders"))
         Assert.Equal("0000000001, 0000000002", QuoteWerksValue("CustomText04"))
         Assert.Null(QuoteWerksValue("CustomText03"))
+
+        ' A vendor whose lines are all left out (no quantity, excluded) gets no order.
+        OpenOrder(Header.Replace("DocStatus='Accepted'", "DocStatus='Purchase'"))
+        Using selectors As New Selectors({1})
+            Assert.EndsWith("No Line Items found on the document for the Supplier 'Cable World Ltd'.", Transfer()(0))
+        End Using
+        Assert.Equal(2, Records("PurchaseOrders").Count)
     End Sub
 
     <Fact>
-    Public Sub ASuppliersAccountComesFromTheQuoteWerksVendorsDatabase()
+    Public Sub ASuppliersAccountComesFromTheQuoteWerksVendorsDatabaseOrItsName()
         SetOption("SageSuppAccountInQW", "True")
         SetOption("VendorSelect", "False")
         Directory.CreateDirectory(QuoteWerksFolder)
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "standin", "QuoteWerks", "Vendors.mdb"), DataPath("QuoteWerks\Vendors.mdb"))
         Using con As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & DataPath("QuoteWerks\Vendors.mdb"))
             con.Open()
-            Call New Mono.Data.Sqlite.SqliteCommand("INSERT INTO Vendors (Name, AccountNumber) VALUES ('Cables', 'CABL001')", con).ExecuteNonQuery()
+            Call New Mono.Data.Sqlite.SqliteCommand("INSERT INTO Vendors (Name, AccountNumber) VALUES ('Dock Direct Ltd', 'DOCK999'), ('Cables', 'CABL001')", con).ExecuteNonQuery()
         End Using
-        OpenDocument(Header.Replace("DocStatus='Accepted'", "DocStatus='Purchase'"), Product("CAB-HDMI", "Cables", "5", "9", "3"))
-        Assert.StartsWith("TalsaTo completed successfully!", Transfer().Single())
-        Dim order As XElement = Records("PurchaseOrders").Single()
-        Assert.Equal("CABL001", order.@SupplierReference)
-        Assert.Equal("Standard CAB-HDMI CAB-HDMI from QuoteWerks 15 3", Lines(order).Single())
+        ' The first vendor's account is not in Sage: found by its name instead.
+        OpenDocument(Header.Replace("DocStatus='Accepted'", "DocStatus='Purchase'"), Product("DOCK-USB", "Dock Direct Ltd", "1", "140", "95"), Product("CAB-HDMI", "Cables", "5", "9", "3"))
+        Dim texts() As String = Transfer(DialogResult.Yes)
+        Assert.StartsWith("The specified Supplier Account Reference 'DOCK999' could not be found in the Sage 200 Accounts.", texts(0))
+        Assert.StartsWith("TalsaTo completed successfully!", texts(1))
+        Dim orders As List(Of XElement) = Records("PurchaseOrders")
+        Assert.Equal({"DOCK001", "CABL001"}, orders.Select(Function(o) o.@SupplierReference))
+        Assert.Equal("Standard CAB-HDMI CAB-HDMI from QuoteWerks 15 3", Lines(orders(1)).Single())
     End Sub
 
     <Theory>
@@ -237,8 +248,8 @@ Public Class TalsaToTests
         Dim document As XElement = Records(sTable).Single()
         Assert.Equal("HARB001", document.@CustomerReference)
         ' The pro forma takes the lines as an order does; an invoice and a credit note the lines
-        ' of the QuoteWerks totals.
-        Assert.Equal(If(sAllocated = "0", OrderLines.Where(Function(l) Not l.StartsWith("Comment") AndAlso Not l.StartsWith("Charge")), OrderLines), Lines(document))
+        ' of the QuoteWerks totals, its shipping as a free text line.
+        Assert.Equal(If(sAllocated = "0", OrderLines.Where(Function(l) Not l.StartsWith("Comment") AndAlso Not l.StartsWith("Charge")).Append("FreeText Carriage 25 5"), OrderLines), Lines(document))
         Assert.Equal(sAllocated, Holding("LAP-100"))
         Assert.Equal("0000000001", QuoteWerksValue("CustomText03"))
         Assert.Equal("True", QuoteWerksValue("Locked"))
@@ -423,19 +434,42 @@ Public Class TalsaToTests
         Dim sHeader As String = Header.Replace("SoldToCompany='Harbour Engineering Ltd' SoldToCountry='United Kingdom'", "SoldToCompany='Atelier Lyonnais SARL' SoldToCountry='France'") _
             .Replace("ExchangeRate='1'", "ExchangeRate='1.2'").Replace("_x0026_AlternateCurrencyIdentifier='(none)'", "_x0026_AlternateCurrencyIdentifier='EUR'")
         SetOption("PromptDuplicateCustomerPOSales", "False")
-        OpenDocument(sHeader, Product("LAP-100", "Northern Computers Ltd", "2", "650", "450", "AlternateUnitPrice='760' AlternateExtendedPrice='1520'"))
+        Dim sLine As String = Product("LAP-100", "Northern Computers Ltd", "2", "650", "450", "AlternateUnitPrice='760' AlternateExtendedPrice='1520'")
+        OpenDocument(sHeader, sLine)
         Assert.EndsWith("The exchange rate on the QuoteWerks Document (1.2) is not the Sage 200 rate for EUR (1.17).", Transfer().Single())
 
-        ' The document's rate taken, its euro prices as they are; without them the sterling prices converted.
+        ' The document's rate taken, its euro prices as they are, Sage's sterling prices converted;
+        ' without them the document's sterling prices converted.
         SetOption("SageSOQWExchangeRate", "True")
         Transfer()
+        SetOption("SuppressValidationCheckOverridePrice", "False")
+        OpenDocument(sHeader, sLine)
+        Transfer()
+        SetOption("SuppressValidationCheckOverridePrice", "True")
         SetOption("UseAlternatePriceFields", "False")
-        OpenDocument(sHeader, Product("LAP-100", "Northern Computers Ltd", "2", "650", "450", "AlternateUnitPrice='760' AlternateExtendedPrice='1520'"))
+        OpenDocument(sHeader, sLine)
         Transfer()
         Dim orders As List(Of XElement) = Records("SalesOrders")
         Assert.Equal({"LYON001", "EUR", "1.2"}, {orders(0).@CustomerReference, orders(0).@CurrencyCode, orders(0).@ExchangeRate})
-        Assert.Equal({"760", "1520"}, {orders(0).Element("Line").@UnitPrice, orders(0).Element("Line").@NetValue})
-        Assert.Equal({"780", "1560"}, {orders(1).Element("Line").@UnitPrice, orders(1).Element("Line").@NetValue})
+        Assert.Equal({"760 1520", "838.8 1677.6", "780 1560"}, orders.Select(Function(o) o.Element("Line").@UnitPrice & " " & o.Element("Line").@NetValue))
+    End Sub
+
+    <Fact>
+    Public Sub AForeignDocumentsPurchaseOrdersAreInTheirSuppliersCurrencies()
+        ' The document's euro costs stay on a euro supplier's order, and are sterling again on a
+        ' sterling supplier's; Sage's sterling costs are converted.
+        SetOption("VendorSelect", "False")
+        SetRecord("Suppliers", "Reference", "DOCK001", "CurrencyCode", "EUR")
+        Dim sHeader As String = Header.Replace("DocStatus='Accepted'", "DocStatus='Purchase'").Replace("ExchangeRate='1'", "ExchangeRate='1.2'") _
+            .Replace("_x0026_AlternateCurrencyIdentifier='(none)'", "_x0026_AlternateCurrencyIdentifier='EUR'")
+        Dim lines() As String = {Product("LAP-100", "Northern Computers Ltd", "2", "650", "450", "AlternateUnitCost='540' AlternateExtendedCost='1080'"),
+                                 Product("DOCK-USB", "Dock Direct Ltd", "1", "140", "95", "AlternateUnitCost='114' AlternateExtendedCost='114'")}
+        OpenDocument(sHeader, lines)
+        Transfer()
+        SetOption("SuppressValidationCheckOverrideCost", "False")
+        OpenDocument(sHeader, lines)
+        Transfer()
+        Assert.Equal({"GBP 450 900", "EUR 114 114", "GBP 450 900", "EUR 111.15 111.15"}, Records("PurchaseOrders").Select(Function(o) o.@CurrencyCode & " " & o.Element("Line").@UnitCost & " " & o.Element("Line").@NetValue))
     End Sub
 
     <Fact>
@@ -457,8 +491,9 @@ Public Class TalsaToTests
     Public Sub APurchaseOrderOverTheSuppliersLimitIsRefusedUnlessIgnored()
         SetOption("VendorSelect", "False")
         SetOption("PromptCreditLimitSales", "False")
-        OpenDocument(Header.Replace("DocStatus='Accepted'", "DocStatus='Purchase' CustomMemo01='Site office&#10;1 Dock Road&#10;&#10;&#10;Bristol&#10;&#10;BS2 0XX'"),
-                     Product("LAP-100", "Northern Computers Ltd", "20", "650", "450"))
+        Dim sHeader As String = Header.Replace("DocStatus='Accepted'", "DocStatus='Purchase' CustomMemo01='Site office&#10;1 Dock Road&#10;&#10;&#10;Bristol&#10;&#10;BS2 0XX'")
+        Dim sLine As String = Product("LAP-100", "Northern Computers Ltd", "20", "650", "450", "ShippingAmount='40'")
+        OpenDocument(sHeader, sLine)
         Dim texts() As String = Transfer()
         Assert.EndsWith("The Purchase Order would take the supplier 'Northern Computers Ltd' over its credit limit.", texts(0))
         Assert.StartsWith("Creating the Product Purchase Order for Northern Computers Ltd failed. No Documents have been created in Sage 200", texts(1))
@@ -466,7 +501,8 @@ Public Class TalsaToTests
         Assert.Empty(Records("PurchaseOrders"))
         Assert.Null(QuoteWerksValue("Locked"))
 
-        ' Ignored; on hold, to the document's PO delivery address, at the supplier's tax.
+        ' Ignored; on hold, to the document's PO delivery address, at the supplier's tax, its
+        ' carriage too.
         SetOption("IgnoreSupplierOverLimit", "True")
         SetOption("PurchaseDocumentOnHold", "True")
         SetOption("SagePODeliveryAddress", "True")
@@ -475,7 +511,13 @@ Public Class TalsaToTests
         Assert.StartsWith("TalsaTo completed successfully!", Transfer().Single())
         Dim order As XElement = Records("PurchaseOrders").Single()
         Assert.Equal({"True", "Site office", "1 Dock Road", "Bristol", "BS2 0XX"}, {order.@OnHold, order.@DeliveryName, order.@DeliveryAddress1, order.@DeliveryCity, order.@DeliveryPostCode})
-        Assert.Equal("Standard LAP-100 LAP-100 from QuoteWerks 9000 450", Lines(order).Single())
+        Assert.Equal({"Standard LAP-100 LAP-100 from QuoteWerks 9000 450", "FreeText Carriage 40 2"}, Lines(order))
+
+        ' No carriage tax set up: the carriage is not taxed, whatever the supplier's.
+        SetOption("SagePurchaseCarriageTaxCode", "0")
+        OpenDocument(sHeader, sLine)
+        Transfer()
+        Assert.Equal("FreeText Carriage 40 0", Lines(Records("PurchaseOrders")(1)).Last())
     End Sub
 
 

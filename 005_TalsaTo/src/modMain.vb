@@ -1014,6 +1014,7 @@ Module modMain
                 If aryFindVendor(i) = True Then
                     Dim oContact As New hit.CRM.Contact
                     bSearchOnName = True
+                    bSupplierFound = False
 
                     frm.SetMessageText(sIncProgText & vbCrLf & "    - Product Suppliers Info from QuoteWerks...")
 

@@ -26,6 +26,7 @@ Namespace Document
             CustomerPO = header.GetDocumentHeaderValue("SoldToPONumber")
             Dim sRate As String = header.GetDocumentHeaderValue("ExchangeRate")
             ExchangeRate = If(IsNumeric(sRate), CDbl(sRate), -1)
+            AlternateCurrency = header.GetDocumentHeaderValue("&AlternateCurrencyIdentifier")
             CarriageSales = LineItem.Number(header.GetDocumentHeaderValue(fields.PricePrefix & "ShippingAmount"))
 
             ContactSoldAddress = New Contact(QWApp, If(String.IsNullOrEmpty(sCustomerType), "SoldTo", sCustomerType))
@@ -91,6 +92,8 @@ Namespace Document
         Public ReadOnly Property CustomerPO As String
         ''' <summary>The document's exchange rate; -1 when it gives none.</summary>
         Public Property ExchangeRate As Double
+        ''' <summary>The currency of the alternate amounts (the ExchangeRate's); "(none)" for none.</summary>
+        Public ReadOnly Property AlternateCurrency As String
         ''' <summary>The Sage sales document's number; "TBA" until one is created.</summary>
         Public Property SageSalesDocNo As String = "TBA"
 

@@ -268,16 +268,17 @@ Namespace Sage200
 
         ''' <summary>
         ''' Creates a sales invoice of the lines that make the QuoteWerks totals (product, charge and
-        ''' discount lines, not Exclude ones; products of no quantity left out), at their prices and
-        ''' tax, the stock not allocated.
+        ''' discount lines, not Exclude ones; products of no quantity left out) and of its shipping (a
+        ''' free text line at the sales carriage's tax and nominal codes), at their prices and tax,
+        ''' the stock not allocated.
         ''' </summary>
         Public Function SalesInvoiceCreate(ByVal doc As Document.Document, ByVal bChangeSign As Boolean) As Boolean
-            Return PostSales("SalesInvoices", Nothing, doc, bChangeSign)
+            Return PostSales("SalesInvoices", Nothing, doc, bChangeSign, bTransferShippingCost:=True, sShippingCostLineType:="FreeText", sShippingCostDescription:="Carriage")
         End Function
 
         ''' <summary>Creates a sales credit note as SalesInvoiceCreate does an invoice.</summary>
         Public Function SalesCreditNoteCreate(ByVal doc As Document.Document, ByVal bChangeSign As Boolean) As Boolean
-            Return PostSales("SalesCreditNotes", Nothing, doc, bChangeSign)
+            Return PostSales("SalesCreditNotes", Nothing, doc, bChangeSign, bTransferShippingCost:=True, sShippingCostLineType:="FreeText", sShippingCostDescription:="Carriage")
         End Function
 
         ''' <summary>
@@ -293,8 +294,8 @@ Namespace Sage200
         ''' - bTaxFromCustomer: every line takes the customer's tax code, else bTaxFromDocument the
         '''   QuoteWerks line's, else an item's own (free text lines the QuoteWerks line's);
         ''' - the exchange rate of a customer in another currency is the QuoteWerks rate, which must
-        '''   be Sage's unless bSuppressExchangeRateError; the prices are converted with it unless
-        '''   bUseAlternatePriceFields (they are then in that currency already);
+        '''   be Sage's unless bSuppressExchangeRateError; Sage's prices are converted with it, and
+        '''   QuoteWerks' unless bUseAlternatePriceFields (they are then in that currency already);
         ''' - sPromisedDate, sRequestedDate: the document's delivery dates (a product line's own come
         '''   first); a date before today is refused unless bSuppressDeliveryDatePast;
         ''' - a customer on hold is refused unless bIgnoreCustomerOnHold; bDocumentOnHold puts the
@@ -366,9 +367,11 @@ Namespace Sage200
                     sale.RemoveLines()
                 End If
 
-                ' Prices are converted to the document's currency; amounts are signed.
+                ' Prices are converted to the document's currency (QuoteWerks' alternate ones are in
+                ' it); amounts are signed.
                 Dim dSign As Double = If(bChangeSign, -1, 1)
-                Dim dRate As Double = If(bUseAlternatePriceFields, 1, Val(sale("ExchangeRate"))) * dSign
+                Dim dRate As Double = Val(sale("ExchangeRate")) * dSign
+                Dim dDocRate As Double = If(bUseAlternatePriceFields, dSign, dRate)
                 Dim stock As Api.Table = m_company.Table("StockItems")
                 Dim charges As Api.Table = m_company.Table("Charges")
                 Dim filter As New LineFilter With {.Exclude = bTransferExcludeLines, .DontPrint = bTransferDontPrintLines, .Comments = bTransferComments, .GroupHeaders = bTransferGroupHeaders,
@@ -395,8 +398,8 @@ Namespace Sage200
                         row("UnitPrice") = Math.Round(Val(item("SellingPrice")) * dRate, 4)
                         dNet = Math.Round(dQuantity * Val(item("SellingPrice")) * dRate, 2)
                     Else
-                        row("UnitPrice") = Math.Round(If(line.LineType = hitLineType.hitProduct, line.UnitPrice, line.NetPrice) * dRate, 4)
-                        dNet = Math.Round(line.NetPrice * dRate, 2)
+                        row("UnitPrice") = Math.Round(If(line.LineType = hitLineType.hitProduct, line.UnitPrice, line.NetPrice) * dDocRate, 4)
+                        dNet = Math.Round(line.NetPrice * dDocRate, 2)
                     End If
                     row("NetValue") = dNet
                     row("UnitCost") = Math.Round(If(bStock AndAlso Not (bOverrideCost AndAlso CanOverrideSOPCosts), Val(item("CostPrice")), CDbl(line.UnitCost)) * dSign, 4)
@@ -436,10 +439,10 @@ Namespace Sage200
                     row("Code") = sShippingCostCode
                     row("Description") = sShippingCostDescription
                     row("Quantity") = 1
-                    row("UnitPrice") = Math.Round(doc.CarriageSales * dRate, 4)
-                    row("NetValue") = Math.Round(doc.CarriageSales * dRate, 2)
+                    row("UnitPrice") = Math.Round(doc.CarriageSales * dDocRate, 4)
+                    row("NetValue") = Math.Round(doc.CarriageSales * dDocRate, 2)
                     row("TaxCode") = doc.CarriageTaxCodeSales
-                    row("TaxValue") = Math.Round(doc.CarriageTaxSales * dRate, 2)
+                    row("TaxValue") = Math.Round(doc.CarriageTaxSales * dDocRate, 2)
                     row("NominalCode") = doc.CarriageNominalCodeSales
                 End If
 
@@ -461,8 +464,14 @@ Namespace Sage200
         ''' Creates a purchase order to the supplier of the vendor's product lines (their Vendor) and
         ''' returns its number in sPONumber. The options as PostSales', for costs; besides:
         ''' - only the vendor's product lines go, and its charge and discount lines (bTransferCharges,
-        '''   bTransferDiscounts) or those of no vendor; text lines go on every order;
+        '''   bTransferDiscounts) or those of no vendor; text lines go on every order; a vendor none of
+        '''   whose product lines goes gets no order;
+        ''' - the shipping of the vendor's lines goes as one free text carriage line at the purchase
+        '''   carriage's tax and nominal codes (untaxed when its tax ID is 0);
         ''' - bTaxFromSupplier: every line takes the supplier's tax code, else the QuoteWerks line's;
+        ''' - the order is in the supplier's currency: Sage's costs are converted to it, and the
+        '''   document's unless bUseAlternatePriceFields puts them in that currency already (else
+        '''   they go back to the base currency at the document's rate first);
         ''' - a stock line goes to the line's, the preferred or the document's warehouse, else to the
         '''   first holding the item;
         ''' - the delivery address is the document's PO delivery address text (bPODeliveryAddress,
@@ -477,7 +486,9 @@ Namespace Sage200
                                             ByVal bOverrideDeliveryAddress As Boolean, ByVal bOverrideDescription As Boolean, ByVal bOverrideCost As Boolean, ByVal sPreferredWarehouse As String, ByVal bTaxFromSupplier As Boolean,
                                             ByVal bUseAlternatePriceFields As Boolean, ByVal bIgnoreSupplierOverLimit As Boolean, ByVal bDocumentOnHold As Boolean, ByVal bPODeliveryAddress As Boolean) As Boolean
             Try
-                Dim first As LineItem = doc.LineItems.FirstOrDefault(Function(l) l.LineType = hitLineType.hitProduct AndAlso l.Vendor IsNot Nothing AndAlso String.Compare(l.VendorName, sVendor, True) = 0)
+                Dim filter As New LineFilter With {.Exclude = bTransferExcludeLines, .DontPrint = bTransferDontPrintLines, .Comments = bTransferComments, .GroupHeaders = bTransferGroupHeaders,
+                    .SubTotals = bTransferSubTotals, .RunningSubTotals = bTransferRunningSubTotals, .Charges = bTransferCharges, .Discounts = bTransferDiscounts, .ZeroQuantity = bTransferZeroQuantity, .ZeroPrice = bTransferZeroPrice}
+                Dim first As LineItem = doc.LineItems.FirstOrDefault(Function(l) l.LineType = hitLineType.hitProduct AndAlso l.Vendor IsNot Nothing AndAlso String.Compare(l.VendorName, sVendor, True) = 0 AndAlso filter.Passes(l))
                 If first Is Nothing Then Throw New ApplicationException("No Line Items found on the document for the Supplier '" & sVendor & "'.")
                 Dim supplier As Api.Record = Account("Suppliers", first.Vendor.CompanyID)
                 If supplier Is Nothing Then Throw New ApplicationException("The supplier account '" & first.Vendor.CompanyID & "' does not exist in Sage 200.")
@@ -499,12 +510,15 @@ Namespace Sage200
                 SetAnalysis(order, doc.PurchaseNotes01, doc.PurchaseNotes02, doc.PurchaseNotes03, doc.PurchaseNotes04, doc.PurchaseNotes05, doc.PurchaseNotes06)
                 SetOverrides(order, doc.OverrideFieldsPurchase, doc.OverrideValuesPurchase, doc.OverrideBlanksPurchase)
 
-                Dim dRate As Double = If(bUseAlternatePriceFields, 1, Val(order("ExchangeRate"))) * If(bChangeSign, -1, 1)
+                ' Sage's costs are in the base currency, the document's in its own (the alternate one, at
+                ' the document's rate); both are converted to the supplier's; amounts are signed.
+                Dim dSign As Double = If(bChangeSign, -1, 1)
+                Dim dRate As Double = Val(order("ExchangeRate")) * dSign
+                Dim dDocRate As Double = If(Not bUseAlternatePriceFields, dRate, If(String.Compare(doc.AlternateCurrency, CStr(order("CurrencyCode")), True) = 0, dSign, dRate / doc.ExchangeRate))
                 Dim stock As Api.Table = m_company.Table("StockItems")
                 Dim holdings As Api.Table = m_company.Table("WarehouseItems")
                 Dim dTotal As Double = 0
-                Dim filter As New LineFilter With {.Exclude = bTransferExcludeLines, .DontPrint = bTransferDontPrintLines, .Comments = bTransferComments, .GroupHeaders = bTransferGroupHeaders,
-                    .SubTotals = bTransferSubTotals, .RunningSubTotals = bTransferRunningSubTotals, .Charges = bTransferCharges, .Discounts = bTransferDiscounts, .ZeroQuantity = bTransferZeroQuantity, .ZeroPrice = bTransferZeroPrice}
+                Dim dCarriage As Double = 0
 
                 For Each line As LineItem In doc.LineItems.Where(AddressOf filter.Passes)
                     If Priced(line) AndAlso String.Compare(line.VendorName, sVendor, True) <> 0 AndAlso (line.LineType = hitLineType.hitProduct OrElse line.VendorName <> "") Then Continue For
@@ -514,6 +528,7 @@ Namespace Sage200
                         row("Description") = line.ShortNamePurchase
                         Continue For
                     End If
+                    If String.Compare(line.VendorName, sVendor, True) = 0 Then dCarriage += line.ShippingCost
                     Dim item As Api.Record = If(line.LineType = hitLineType.hitProduct, Find(stock, line.CodeSales), Nothing)
                     row("LineType") = If(item Is Nothing, "FreeText", "Standard")
                     row("Code") = If(item Is Nothing, "", item("Code"))
@@ -526,8 +541,8 @@ Namespace Sage200
                         row("UnitCost") = Math.Round(Val(item("CostPrice")) * dRate, 4)
                         dNet = Math.Round(dQuantity * Val(item("CostPrice")) * dRate, 2)
                     Else
-                        row("UnitCost") = Math.Round(If(line.LineType = hitLineType.hitProduct, line.UnitCost, line.NetCost) * dRate, 4)
-                        dNet = Math.Round(line.NetCost * dRate, 2)
+                        row("UnitCost") = Math.Round(If(line.LineType = hitLineType.hitProduct, line.UnitCost, line.NetCost) * dDocRate, 4)
+                        dNet = Math.Round(line.NetCost * dDocRate, 2)
                     End If
                     row("NetValue") = dNet
                     Dim sTaxCode As String = If(bTaxFromSupplier, CStr(supplier("TaxCode")), line.TaxCode)
@@ -546,6 +561,21 @@ Namespace Sage200
                     SetAnalysis(row, line.PurchaseNotes01, line.PurchaseNotes02, line.PurchaseNotes03, line.PurchaseNotes04, line.PurchaseNotes05, line.PurchaseNotes06)
                     SetOverrides(row, line.OverrideFieldsPurchase, line.OverrideValuesPurchase, line.OverrideBlanksPurchase)
                 Next
+
+                If dCarriage <> 0 Then
+                    Dim dNet As Double = Math.Round(dCarriage * dDocRate, 2)
+                    Dim sTaxCode As String = If(bTaxFromSupplier AndAlso doc.CarriageTaxIDPurchase <> 0, CStr(supplier("TaxCode")), doc.CarriageTaxCodePurchase)
+                    Dim row As Api.Record = order.AddLine()
+                    row("LineType") = "FreeText"
+                    row("Description") = "Carriage"
+                    row("Quantity") = 1
+                    row("UnitCost") = dNet
+                    row("NetValue") = dNet
+                    row("TaxCode") = sTaxCode
+                    row("TaxValue") = Math.Round(dNet * TaxRate(sTaxCode) / 100, 2)
+                    row("NominalCode") = doc.CarriageNominalCodePurchase
+                    dTotal += dNet + Math.Round(dNet * TaxRate(sTaxCode) / 100, 2)
+                End If
 
                 If Val(supplier("CreditLimit")) > 0 AndAlso Val(supplier("Balance")) + dTotal > Val(supplier("CreditLimit")) AndAlso Not bIgnoreSupplierOverLimit Then
                     Throw New ApplicationException("The Purchase Order would take the supplier '" & CStr(supplier("Name")) & "' over its credit limit.")
