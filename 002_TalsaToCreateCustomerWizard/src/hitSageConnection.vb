@@ -291,34 +291,7 @@ Public Class hitSageConnection
     ''' <returns>array list of entries</returns>
     Public Function GetDepartmentData() As String()
 
-        Dim ws As Object
-        Dim Index As Integer
-        Dim aData(0) As String
-
-        aData(0) = ""
-
-        Try
-
-            ws = m_ws.CreateObject("DepartmentData")
-
-            For Index = 1 To ws.Count
-
-                ws.Read(Index)
-
-                ReDim Preserve aData(Index - 1)
-                aData(Index - 1) = Format(CInt(ws.Fields.Item("NUMBER").Value), "000") & " - " & ws.Fields.Item("NAME").Value
-
-            Next
-
-        Catch oException As Exception
-
-            Call UserMessaging.FatalErrorMessage("Fatal Error getting Department data." + vbNewLine + vbNewLine + oException.Message)
-
-        Finally
-
-            GetDepartmentData = aData
-
-        End Try
+        Return GetRecordList("DepartmentData", "Department", Function(ws, Index) Format(CInt(ws.Fields.Item("NUMBER").Value), "000") & " - " & ws.Fields.Item("NAME").Value)
 
     End Function
 
@@ -329,34 +302,39 @@ Public Class hitSageConnection
     ''' <returns>array list of entries</returns>
     Public Function GetCurrencyData() As String()
 
-        Dim ws As Object
-        Dim Index As Integer
-        Dim aData(0) As String
+        Return GetRecordList("CurrencyData", "Currency", Function(ws, Index) Format(Index, "00") & " - " & ws.Fields.Item("NAME").Value & " - " & ws.Fields.Item("CODE").Value)
 
-        aData(0) = ""
+    End Function
+
+    ''' <summary>
+    ''' One entry for each record of the SDO object sObject, made by fEntry of the record and its
+    ''' position (from 1); a single empty entry without records. A failed read is reported as a
+    ''' fatal error in getting sWhat data and yields the entries made so far.
+    ''' </summary>
+    Protected Function GetRecordList(ByVal sObject As String, ByVal sWhat As String, ByVal fEntry As Func(Of Object, Integer, String)) As String()
+
+        Dim aData() As String = {""}
 
         Try
 
-            ws = m_ws.CreateObject("CurrencyData")
+            Dim ws As Object = m_ws.CreateObject(sObject)
 
-            For Index = 1 To ws.Count
+            For Index As Integer = 1 To ws.Count
 
                 ws.Read(Index)
 
                 ReDim Preserve aData(Index - 1)
-                aData(Index - 1) = Format(Index, "00") & " - " & ws.Fields.Item("NAME").Value & " - " & ws.Fields.Item("CODE").Value
+                aData(Index - 1) = fEntry(ws, Index)
 
             Next
 
         Catch oException As Exception
 
-            Call UserMessaging.FatalErrorMessage("Fatal Error getting Currency data." + vbNewLine + vbNewLine + oException.Message)
-
-        Finally
-
-            GetCurrencyData = aData
+            Call UserMessaging.FatalErrorMessage("Fatal Error getting " & sWhat & " data." + vbNewLine + vbNewLine + oException.Message)
 
         End Try
+
+        Return aData
 
     End Function
 

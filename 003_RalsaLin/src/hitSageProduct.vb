@@ -22,34 +22,7 @@ Public Class hitSageProduct
     ''' </summary>
     Public Function GetStockCategoryData() As String()
 
-        Dim ws As Object
-        Dim Index As Integer
-        Dim aData(0) As String
-
-        aData(0) = ""
-
-        Try
-
-            ws = m_ws.CreateObject("StockCategoryData")
-
-            For Index = 1 To ws.Count
-
-                ws.Read(Index)
-
-                ReDim Preserve aData(Index - 1)
-                aData(Index - 1) = Format(Index, "000") & " - " & ws.Fields.Item("NAME").Value
-
-            Next
-
-        Catch oException As Exception
-
-            Call UserMessaging.FatalErrorMessage("Fatal Error getting Stock Category data." + vbNewLine + vbNewLine + oException.Message)
-
-        Finally
-
-            GetStockCategoryData = aData
-
-        End Try
+        Return GetRecordList("StockCategoryData", "Stock Category", Function(ws, Index) Format(Index, "000") & " - " & ws.Fields.Item("NAME").Value)
 
     End Function
 
@@ -58,34 +31,7 @@ Public Class hitSageProduct
     ''' </summary>
     Public Function GetSupplierAccountData() As String()
 
-        Dim ws As Object
-        Dim Index As Integer
-        Dim aData(0) As String
-
-        aData(0) = ""
-
-        Try
-
-            ws = m_ws.CreateObject("PurchaseRecord")
-
-            For Index = 1 To ws.Count
-
-                ws.Read(Index)
-
-                ReDim Preserve aData(Index - 1)
-                aData(Index - 1) = ws.Fields.Item("ACCOUNT_REF").Value
-
-            Next
-
-        Catch oException As Exception
-
-            Call UserMessaging.FatalErrorMessage("Fatal Error getting Supplier Account data." + vbNewLine + vbNewLine + oException.Message)
-
-        Finally
-
-            GetSupplierAccountData = aData
-
-        End Try
+        Return GetRecordList("PurchaseRecord", "Supplier Account", Function(ws, Index) ws.Fields.Item("ACCOUNT_REF").Value)
 
     End Function
 
