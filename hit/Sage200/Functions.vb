@@ -547,8 +547,9 @@ Namespace Sage200
                     row("NetValue") = dNet
                     Dim sTaxCode As String = If(bTaxFromSupplier, CStr(supplier("TaxCode")), line.TaxCode)
                     row("TaxCode") = sTaxCode
-                    row("TaxValue") = Math.Round(dNet * TaxRate(sTaxCode) / 100, 2)
-                    dTotal += dNet + Math.Round(dNet * TaxRate(sTaxCode) / 100, 2)
+                    Dim dTax As Double = Math.Round(dNet * TaxRate(sTaxCode) / 100, 2)
+                    row("TaxValue") = dTax
+                    dTotal += dNet + dTax
                     If item IsNot Nothing Then
                         Dim sWarehouse As String = WarehouseOf(line, sPreferredWarehouse, doc)
                         If sWarehouse = "" Then sWarehouse = CStr(HoldingOf(holdings, CStr(item("Code")), "")?.Item("Warehouse"))
@@ -572,9 +573,10 @@ Namespace Sage200
                     row("UnitCost") = dNet
                     row("NetValue") = dNet
                     row("TaxCode") = sTaxCode
-                    row("TaxValue") = Math.Round(dNet * TaxRate(sTaxCode) / 100, 2)
+                    Dim dTax As Double = Math.Round(dNet * TaxRate(sTaxCode) / 100, 2)
+                    row("TaxValue") = dTax
                     row("NominalCode") = doc.CarriageNominalCodePurchase
-                    dTotal += dNet + Math.Round(dNet * TaxRate(sTaxCode) / 100, 2)
+                    dTotal += dNet + dTax
                 End If
 
                 If Val(supplier("CreditLimit")) > 0 AndAlso Val(supplier("Balance")) + dTotal > Val(supplier("CreditLimit")) AndAlso Not bIgnoreSupplierOverLimit Then
