@@ -434,24 +434,32 @@ Public Class TalsaToTests
         Dim sHeader As String = Header.Replace("SoldToCompany='Harbour Engineering Ltd' SoldToCountry='United Kingdom'", "SoldToCompany='Atelier Lyonnais SARL' SoldToCountry='France'") _
             .Replace("ExchangeRate='1'", "ExchangeRate='1.2'").Replace("_x0026_AlternateCurrencyIdentifier='(none)'", "_x0026_AlternateCurrencyIdentifier='EUR'")
         SetOption("PromptDuplicateCustomerPOSales", "False")
-        Dim sLine As String = Product("LAP-100", "Northern Computers Ltd", "2", "650", "450", "AlternateUnitPrice='760' AlternateExtendedPrice='1520'")
+        Dim sLine As String = Product("LAP-100", "Northern Computers Ltd", "2", "650", "450", "AlternateUnitPrice='760' AlternateExtendedPrice='1520' AlternateUnitCost='528'")
         OpenDocument(sHeader, sLine)
         Assert.EndsWith("The exchange rate on the QuoteWerks Document (1.2) is not the Sage 200 rate for EUR (1.17).", Transfer().Single())
 
-        ' The document's rate taken, its euro prices as they are, Sage's sterling prices converted;
-        ' without them the document's sterling prices converted.
+        ' The document's rate taken, its euro prices and costs as they are, Sage's sterling ones
+        ' converted; without them the document's sterling ones converted.
         SetOption("SageSOQWExchangeRate", "True")
         Transfer()
         SetOption("SuppressValidationCheckOverridePrice", "False")
+        SetOption("SuppressValidationCheckOverrideCost", "False")
         OpenDocument(sHeader, sLine)
         Transfer()
         SetOption("SuppressValidationCheckOverridePrice", "True")
+        SetOption("SuppressValidationCheckOverrideCost", "True")
         SetOption("UseAlternatePriceFields", "False")
         OpenDocument(sHeader, sLine)
         Transfer()
         Dim orders As List(Of XElement) = Records("SalesOrders")
         Assert.Equal({"LYON001", "EUR", "1.2"}, {orders(0).@CustomerReference, orders(0).@CurrencyCode, orders(0).@ExchangeRate})
-        Assert.Equal({"760 1520", "838.8 1677.6", "780 1560"}, orders.Select(Function(o) o.Element("Line").@UnitPrice & " " & o.Element("Line").@NetValue))
+        Assert.Equal({"760 1520 528", "838.8 1677.6 540", "780 1560 540"}, orders.Select(Function(o) o.Element("Line").@UnitPrice & " " & o.Element("Line").@NetValue & " " & o.Element("Line").@UnitCost))
+
+        ' An invoice keeps the euro prices too.
+        SetOption("UseAlternatePriceFields", "True")
+        OpenDocument(sHeader.Replace("DocType='ORDER' DocStatus='Accepted'", "DocType='INVOICE' DocStatus='Ready'").Replace("ExchangeRate='1.2'", "ExchangeRate='1.17'"), sLine)
+        Transfer()
+        Assert.Equal("760 1520", Records("SalesInvoices").Single().Element("Line").@UnitPrice & " " & Records("SalesInvoices").Single().Element("Line").@NetValue)
     End Sub
 
     <Fact>

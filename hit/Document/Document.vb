@@ -28,6 +28,7 @@ Namespace Document
             ExchangeRate = If(IsNumeric(sRate), CDbl(sRate), -1)
             AlternateCurrency = header.GetDocumentHeaderValue("&AlternateCurrencyIdentifier")
             CarriageSales = LineItem.Number(header.GetDocumentHeaderValue(fields.PricePrefix & "ShippingAmount"))
+            PricesInAlternateCurrency = fields.PricePrefix <> ""
 
             ContactSoldAddress = New Contact(QWApp, If(String.IsNullOrEmpty(sCustomerType), "SoldTo", sCustomerType))
             ContactDelAddress = New Contact(QWApp, If(String.IsNullOrEmpty(sSalesDeliveryType), "ShipTo", sSalesDeliveryType))
@@ -94,6 +95,8 @@ Namespace Document
         Public Property ExchangeRate As Double
         ''' <summary>The currency of the alternate amounts (the ExchangeRate's); "(none)" for none.</summary>
         Public ReadOnly Property AlternateCurrency As String
+        ''' <summary>The prices, costs and shipping were read from the alternate currency fields.</summary>
+        Public ReadOnly Property PricesInAlternateCurrency As Boolean
         ''' <summary>The Sage sales document's number; "TBA" until one is created.</summary>
         Public Property SageSalesDocNo As String = "TBA"
 

@@ -269,16 +269,16 @@ Namespace Sage200
         ''' <summary>
         ''' Creates a sales invoice of the lines that make the QuoteWerks totals (product, charge and
         ''' discount lines, not Exclude ones; products of no quantity left out) and of its shipping (a
-        ''' free text line at the sales carriage's tax and nominal codes), at their prices and tax,
-        ''' the stock not allocated.
+        ''' free text line at the sales carriage's tax and nominal codes), at their prices and tax
+        ''' (converted unless the document holds them in the alternate currency), the stock not allocated.
         ''' </summary>
         Public Function SalesInvoiceCreate(ByVal doc As Document.Document, ByVal bChangeSign As Boolean) As Boolean
-            Return PostSales("SalesInvoices", Nothing, doc, bChangeSign, bTransferShippingCost:=True, sShippingCostLineType:="FreeText", sShippingCostDescription:="Carriage")
+            Return PostSales("SalesInvoices", Nothing, doc, bChangeSign, bUseAlternatePriceFields:=doc.PricesInAlternateCurrency, bTransferShippingCost:=True, sShippingCostLineType:="FreeText", sShippingCostDescription:="Carriage")
         End Function
 
         ''' <summary>Creates a sales credit note as SalesInvoiceCreate does an invoice.</summary>
         Public Function SalesCreditNoteCreate(ByVal doc As Document.Document, ByVal bChangeSign As Boolean) As Boolean
-            Return PostSales("SalesCreditNotes", Nothing, doc, bChangeSign, bTransferShippingCost:=True, sShippingCostLineType:="FreeText", sShippingCostDescription:="Carriage")
+            Return PostSales("SalesCreditNotes", Nothing, doc, bChangeSign, bUseAlternatePriceFields:=doc.PricesInAlternateCurrency, bTransferShippingCost:=True, sShippingCostLineType:="FreeText", sShippingCostDescription:="Carriage")
         End Function
 
         ''' <summary>
@@ -294,8 +294,8 @@ Namespace Sage200
         ''' - bTaxFromCustomer: every line takes the customer's tax code, else bTaxFromDocument the
         '''   QuoteWerks line's, else an item's own (free text lines the QuoteWerks line's);
         ''' - the exchange rate of a customer in another currency is the QuoteWerks rate, which must
-        '''   be Sage's unless bSuppressExchangeRateError; Sage's prices are converted with it, and
-        '''   QuoteWerks' unless bUseAlternatePriceFields (they are then in that currency already);
+        '''   be Sage's unless bSuppressExchangeRateError; Sage's prices and costs are converted with
+        '''   it, and QuoteWerks' unless bUseAlternatePriceFields (they are then in that currency already);
         ''' - sPromisedDate, sRequestedDate: the document's delivery dates (a product line's own come
         '''   first); a date before today is refused unless bSuppressDeliveryDatePast;
         ''' - a customer on hold is refused unless bIgnoreCustomerOnHold; bDocumentOnHold puts the
@@ -402,7 +402,7 @@ Namespace Sage200
                         dNet = Math.Round(line.NetPrice * dDocRate, 2)
                     End If
                     row("NetValue") = dNet
-                    row("UnitCost") = Math.Round(If(bStock AndAlso Not (bOverrideCost AndAlso CanOverrideSOPCosts), Val(item("CostPrice")), CDbl(line.UnitCost)) * dSign, 4)
+                    row("UnitCost") = Math.Round(If(bStock AndAlso Not (bOverrideCost AndAlso CanOverrideSOPCosts), Val(item("CostPrice")) * dRate, CDbl(line.UnitCost) * dDocRate), 4)
                     Dim sTaxCode As String = If(bTaxFromCustomer, CStr(customer("TaxCode")), If(bTaxFromDocument OrElse item Is Nothing, line.TaxCode, CStr(item("TaxCode"))))
                     row("TaxCode") = sTaxCode
                     row("TaxValue") = Math.Round(dNet * TaxRate(sTaxCode) / 100, 2)
