@@ -56,6 +56,7 @@ Public Class CustomerWizardTests
             .cboCurrency.SelectedIndex = 1
             .chkTaxCode.Checked = True
             .txtCreditLimit.Text = "2500"
+            .txtVATNumber.Text = "GB123456789"
             .chkBankOnlineReceipts.Checked = True
             Using boxes As New MessageBoxes(DialogResult.Yes, DialogResult.No)
                 .btnFinish.PerformClick()
@@ -77,6 +78,7 @@ Public Class CustomerWizardTests
         Assert.Equal("0", west.Attribute("OVERRIDE_PRODUCT_NOMINAL").Value)
         Assert.NotEqual("0", west.Attribute("OVERRIDE_PRODUCT_TAX").Value)
         Assert.Equal("2500", west.Attribute("CREDIT_LIMIT").Value)
+        Assert.Equal("GB123456789", west.Attribute("VAT_REG_NUMBER").Value)
         Assert.Equal("-1", west.Attribute("BACS").Value)
         Assert.Equal("Eastgate Hotels", created(2).Attribute("NAME").Value)
         Dim delivery = Records("SalesDelivery")

@@ -31,7 +31,7 @@ Public Class DocumentLoadingTests
 
     Private Sub OpenFullDocument()
         OpenDocument(Header,
-            Product("DESK-1 ", "A-DESK", "Desk&#13;&#10;Oak, 1600 mm", "Alpha Furniture", "200", "300", "QtyTotal='2' UnitCost='100' UnitPrice='150' ShippingAmount='10'"),
+            Product("DESK-1 ", "A-DESK", "Desk&#13;&#10;Oak, 1600 mm", "Alpha Furniture", "200", "300", "QtyTotal='2' UnitCost='100' UnitPrice='150' ShippingAmount='10' VendorSourcing='Drop ship'"),
             "LineType='2' Description='Delivered by Friday'",
             "LineType='8' Description='Storage' PriceModifier='D10'",
             Product("CAB-2", "B-CAB", "Filing cabinet", "Beta Supplies", "50", "80", "ShippingAmount='2.5'"),
@@ -146,6 +146,7 @@ Public Class DocumentLoadingTests
         Dim s As String = qw.ParseMacroString("&QWDH_DocNo for &qwdh_SoldToCompany: &QWDI_ManufacturerPartNumber by &QWUS_EmailAddress")
         Assert.Equal("Q2001 for Acme Ltd: &QWDI_ManufacturerPartNumber by ann@x.example", s)
         Assert.Equal("Q2001 for Acme Ltd: CAB-2 by ann@x.example", qw.ParseMacroStringItem(s, 3))
+        Assert.Equal("Alpha Furniture: Drop ship", qw.ParseMacroStringItem("&QWDI_Vendor: &QWDI_VendorSourcing", 0))
     End Sub
 
     <Fact>

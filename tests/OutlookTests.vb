@@ -9,7 +9,7 @@ Public Class OutlookTests
         WriteData("Outlook\folders.xml",
             "<Outlook><Folder Name=""Personal Folders""><Folder Name=""Contacts""><Folder Name=""Customers"">" &
             "<Contact EntryID=""C1"" FullName=""Ann Lee""><UserProperty Name=""AccountRef"" Value=""LEE01""/></Contact>" &
-            "<Contact EntryID=""C2"" FullName=""Bob Hart""/>" &
+            "<DistList FullName=""All customers""/><Contact EntryID=""C2"" FullName=""Bob Hart""/>" &
             "</Folder></Folder></Folder></Outlook>")
     End Sub
 

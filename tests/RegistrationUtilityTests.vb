@@ -32,6 +32,8 @@ Public Class RegistrationUtilityTests
     <Fact>
     Public Sub CreateMenuWritesTheToolsMenuOnceAndKeepsOtherEntries()
         Dim menuFile As String = WriteData("QuoteWerks\menuopts.add", "[Menu]" & vbCrLf & "Other tool=other.exe" & vbCrLf & "-=" & vbCrLf)
+        ' What an earlier run that failed left of the new file is not kept.
+        WriteData("QuoteWerks\menuopts.add.new", "[Menu]" & vbCrLf & "Other tool=other.exe" & vbCrLf)
         Using boxes As New MessageBoxes
             m_form.btnCreateMenu.PerformClick()
             m_form.btnCreateMenu.PerformClick()

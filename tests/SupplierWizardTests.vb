@@ -67,6 +67,9 @@ Public Class SupplierWizardTests
             .txtBankSortCode.Text = "40-11-22"
             .chkBankOnlinePayments.Checked = True
             .txtCreditLimit.Text = "2500"
+            .txtVATNumber.Text = "GB123456789"
+            ' Each credit review date has its own label beside it.
+            Assert.Equal({.datLastReview.Top + 4, .datNextReview.Top + 4}, {.lblLastCredit.Top, .lblNextCredit.Top})
             Using boxes As New MessageBoxes(DialogResult.Yes, DialogResult.No)
                 .btnFinish.PerformClick()
                 Assert.True(.pan2_Mandatory.Visible)
@@ -88,6 +91,7 @@ Public Class SupplierWizardTests
         Assert.Equal("1", west.Attribute("DEF_TAX_CODE").Value)
         Assert.Equal("1", west.Attribute("DEPT_NUMBER").Value)
         Assert.Equal("2500", west.Attribute("CREDIT_LIMIT").Value)
+        Assert.Equal("GB123456789", west.Attribute("VAT_REG_NUMBER").Value)
         Assert.Equal("40-11-22", west.Attribute("BANK_SORT_CODE").Value)
         Assert.Equal("-1", west.Attribute("BACS").Value)
         Assert.Equal("Eastgate Metals", created(2).Attribute("NAME").Value)

@@ -324,6 +324,10 @@ Public Class TalsaToTests
         Dim texts() As String = Transfer(DialogResult.No)
         Assert.StartsWith("Transferring the Document would cause the Customer 'Harbour Engineering Ltd' Account Balance to exceed their Credit Limit.", texts(0))
         Assert.Equal("The QuoteWerks Document will not be transferred because Account checks failed.", texts(1))
+        ' Declined over its credit limit, an account on hold is not let through by accepting that.
+        SetRecord("Customers", "Reference", "HARB001", "OnHold", "True")
+        texts = Transfer(DialogResult.No, DialogResult.Yes)
+        Assert.Equal("The QuoteWerks Document will not be transferred because Account checks failed.", texts(1))
 
         ' Accepted on hold, but Sage 200 takes no order for an account on hold ...
         SetRecord("Customers", "Reference", "HARB001", "Balance", "0", "OnHold", "True")
@@ -369,6 +373,8 @@ Public Class TalsaToTests
         Assert.StartsWith("The Tax Rate on the QuoteWerks Document (17.5) does not match the list of allowed Tax Rates (20|5|0).", Transfer(DialogResult.No).Single())
         OpenOrder(Header.Replace("Changed='False'", "Changed='True'"))
         Assert.StartsWith("The current active Document has been changed since it was last saved.", Transfer(DialogResult.No).Single())
+        OpenOrder(Header.Replace("ExchangeRate='1'", "ExchangeRate=''"))
+        Assert.StartsWith("Fatal Error loading the Document to memory.", Transfer().Single())
         Assert.Empty(Records("SalesOrders"))
         Assert.Null(QuoteWerksValue("Locked"))
     End Sub

@@ -94,13 +94,27 @@ Public Class WorkflowTests
 
     <Fact>
     Public Sub AnAppendRuleWritesTheCorrectedValueIntoTheDocument()
-        StartBeside("QUOTE", "", Product, "LineType=""1"" ManufacturerPartNumber=""P2"" UnitOfMeasure=""""")
+        StartBeside("ORDER", "SoldToPONumber=""PO-1""", Product, "LineType=""1"" ManufacturerPartNumber=""P2"" UnitOfMeasure=""""")
         Using boxes As New MessageBoxes()
             Assert.Equal(0, QW().DocFunctions.DocumentSave())
             Assert.Empty(boxes.Texts)
         End Using
         Assert.Equal({"Box", "Each"}, Document().Elements("Line").Select(Function(l) l.Attribute("UnitOfMeasure").Value))
         Assert.True(Saved())
+
+        ' An empty Append reports the fault as False does; other text than True is written as it stands.
+        Dim rules As XElement = XElement.Load(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "validation.xml"))
+        rules.Elements("Rule")(0).Element("Append").Value = ""
+        rules.Elements("Rule")(2).Element("Append").Value = "Piece"
+        Dim ruleType As Type = Type.GetType("TalsaTo.hitRule, TalsaTo-Workflow", True)
+        SetField(m_form, "pobjRules", ruleType.GetMethod("readRules").Invoke(Activator.CreateInstance(ruleType), {WriteData("validation.xml", rules.ToString())}))
+        QW().DocFunctions.SetDocumentHeaderValue("SoldToPONumber", "")
+        QW().ItemFunctions.LineItemSetValue(1, "UnitOfMeasure", "")
+        Using boxes As New MessageBoxes(DialogResult.Yes)
+            Assert.Equal(0, QW().DocFunctions.DocumentSave())
+            Assert.Contains("field 'Customer PO number'", Assert.Single(boxes.Texts))
+        End Using
+        Assert.Equal({"Box", "Piece"}, Document().Elements("Line").Select(Function(l) l.Attribute("UnitOfMeasure").Value))
     End Sub
 
     <Fact>

@@ -1032,7 +1032,7 @@ Partial Class frmSupplierWizard
         'lblLastCredit
         '
         Me.lblLastCredit.AutoSize = True
-        Me.lblLastCredit.Location = New System.Drawing.Point(247, 141)
+        Me.lblLastCredit.Location = New System.Drawing.Point(247, 115)
         Me.lblLastCredit.Name = "lblLastCredit"
         Me.lblLastCredit.Size = New System.Drawing.Size(96, 13)
         Me.lblLastCredit.TabIndex = 28
@@ -1041,7 +1041,7 @@ Partial Class frmSupplierWizard
         'lblNextCredit
         '
         Me.lblNextCredit.AutoSize = True
-        Me.lblNextCredit.Location = New System.Drawing.Point(247, 115)
+        Me.lblNextCredit.Location = New System.Drawing.Point(247, 141)
         Me.lblNextCredit.Name = "lblNextCredit"
         Me.lblNextCredit.Size = New System.Drawing.Size(98, 13)
         Me.lblNextCredit.TabIndex = 26

@@ -26,7 +26,7 @@ Public Class hitSageSupplier
             Dim oPDataRecord As Object = m_ws.CreateObject("PurchaseRecord")
 
             'check that a supplier with the same supplier code doesn't already exist
-            oPDataRecord.Fields.Item("ACCOUNT_REF").Value = UCase(Left$(frm.txtAccountRef.Text, 30))
+            oPDataRecord.Fields.Item("ACCOUNT_REF").Value = UCase(Left$(frm.txtAccountRef.Text, 8))
 
             ' Both duplicate checks run before AddNew, so a clash throws and nothing is written.
             ' The code is uppercased here as it is when stored.
@@ -81,7 +81,7 @@ Public Class hitSageSupplier
             '@TRADE_CONTACT
             oPDataRecord.Fields.Item("TRADE_CONTACT").Value = Left$(frm.txtTradeContact.Text, 30)
             '@VAT_NUMBER
-            oPDataRecord.Fields.Item("VAT_REG_NUMBER").Value = Left$(frm.txtVATNumber.Text, 8)
+            oPDataRecord.Fields.Item("VAT_REG_NUMBER").Value = Left$(frm.txtVATNumber.Text, 20)
             '@ACCOUNT_STATUS
             oPDataRecord.Fields.Item("ACCOUNT_STATUS").Value = CInt(Left$(frm.cboAccountStatus.Text, 2))
             '@CREDIT_LIMIT

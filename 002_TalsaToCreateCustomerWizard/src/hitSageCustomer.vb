@@ -80,7 +80,7 @@ Public Class hitSageCustomer
 
             iAddressRef = iAddressRef + 1
             sAddCode = CStr(iAddressRef)
-            sAddCode = "000" + sAddCode
+            sAddCode = Right$("000" + sAddCode, 4)
             sActDelRef = sActDelRef + sAddCode
 
         Else
@@ -128,7 +128,7 @@ Public Class hitSageCustomer
             Dim oSDataRecord As Object = m_ws.CreateObject("SalesRecord")
 
             'check that a customer with the same customer code doesn't already exist
-            oSDataRecord.Fields.Item("ACCOUNT_REF").Value = UCase(Left$(frm.txtAccountRef.Text, 30))
+            oSDataRecord.Fields.Item("ACCOUNT_REF").Value = UCase(Left$(frm.txtAccountRef.Text, 8))
 
             ' Both duplicate checks run before AddNew, so a clash throws and nothing is written.
             ' The code is uppercased here as it is when stored.
@@ -183,7 +183,7 @@ Public Class hitSageCustomer
             '@TRADE_CONTACT
             oSDataRecord.Fields.Item("TRADE_CONTACT").Value = Left$(frm.txtTradeContact.Text, 30)
             '@VAT_NUMBER
-            oSDataRecord.Fields.Item("VAT_REG_NUMBER").Value = Left$(frm.txtVATNumber.Text, 8)
+            oSDataRecord.Fields.Item("VAT_REG_NUMBER").Value = Left$(frm.txtVATNumber.Text, 20)
             '@ACCOUNT_STATUS
             oSDataRecord.Fields.Item("ACCOUNT_STATUS").Value = CInt(Left$(frm.cboAccountStatus.Text, 2))
             '@CREDIT_LIMIT

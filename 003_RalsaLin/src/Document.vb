@@ -374,7 +374,7 @@ Public Class Document
         intLineID = QWApp.ItemFunctions.LineItemCount - 1
         'Reset the pro bar
         pro.Minimum = 0
-        pro.Maximum = intLineID
+        pro.Maximum = Math.Max(intLineID, 0)
         pro.Value = 0
 
         Dim intActualQWLineNo As Integer

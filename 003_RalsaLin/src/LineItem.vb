@@ -146,10 +146,10 @@
 		
 		' With the default field, or one named UnitCost in any case, the line's own ExtendedCost
 		' is used. Any other field gives unit cost times quantity, for example 2.50 × 4 = 10.
-		m_netCost = CSng(IIf(String.IsNullOrEmpty(setup.ProductCostPriceField) Or _
+		m_netCost = CSng(IIf(String.IsNullOrEmpty(setup.ProductCostPriceField) OrElse _
 								 setup.ProductCostPriceField.Equals("UnitCost", StringComparison.OrdinalIgnoreCase), _
 									 myItemFunctions.LineItemGetValue(myLineNumber, "ExtendedCost"), m_unitCost * m_quantity))
-		m_netPrice = CSng(IIf(String.IsNullOrEmpty(setup.ProductSellingPriceField) Or _
+		m_netPrice = CSng(IIf(String.IsNullOrEmpty(setup.ProductSellingPriceField) OrElse _
 								 setup.ProductSellingPriceField.Equals("UnitPrice", StringComparison.OrdinalIgnoreCase), _
 									 myItemFunctions.LineItemGetValue(myLineNumber, "ExtendedPrice"), m_unitPrice * m_quantity))
 		

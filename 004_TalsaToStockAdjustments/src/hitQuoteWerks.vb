@@ -148,7 +148,7 @@ Module hitQuoteWerks
             ' "&QWDI_" or "&QWxx_" text is expanded again by the later passes.
             sKeywords = "LineAttributes,LineNumber,LineType,QtyBase,QtyMultiplier1," _
                 & "QtyMultiplier2,QtyMultiplier3,QtyMultiplier4,QtyTotal,QtyGroupMultiplier," _
-                & "Description,Notes,Comment,ItemType,VendorPartNumber,Vendor,ManufacturerPartNumber," _
+                & "Description,Notes,Comment,ItemType,VendorPartNumber,VendorSourcing,Vendor,ManufacturerPartNumber," _
                 & "Manufacturer,PONumber,SONumber,OrderDate,SerialNumber,CloseProbability," _
                 & "PriceProfile,TaxCode,UnitCost,CostModifier,UnitPrice,PriceModifier,UnitList," _
                 & "ExtendedCost,ExtendedPrice,ExtendedList,SalesTax,ShippingAmount,TaxRate," _
@@ -162,7 +162,7 @@ Module hitQuoteWerks
                 & "CustomMemo01,CustomMemo02,CustomMemo03,CustomMemo04,CustomMemo05," _
                 & "CustomNumber01,CustomNumber02,CustomNumber03,CustomNumber04,CustomNumber05," _
                 & "CustomDate01,CustomDate02,CustomDate03,CustomDate04,CustomDate05,ItemURL," _
-                & "VendorSourcing,PictureFile,RecurringStartDate,RecurringEndDate," _
+                & "PictureFile,RecurringStartDate,RecurringEndDate," _
                 & "SpecSheetFile"
             aWords = Split(sKeywords, ",")
             For iLoop = aWords.GetLowerBound(0) To aWords.GetUpperBound(0)

@@ -210,6 +210,7 @@ Partial Public Class frmEventWaiter
         Finally
             'cleanup!
             pbar.Hide()
+            pbar.Dispose()
             pbar = Nothing
         End Try
     End Function
@@ -408,7 +409,7 @@ Partial Public Class frmEventWaiter
 
         Catch ex As ApplicationException
             'checks have failed so handle the errors appropriately
-            If Not CBool(objCurrentRule.Append) Then
+            If String.IsNullOrEmpty(objCurrentRule.Append) OrElse String.Compare(objCurrentRule.Append, "False", True) = 0 Then
                 'take action for validation check failing and the action required is not append
 
                 ' Set message to the user field name if passed in rule file, otherwise use the
@@ -683,7 +684,7 @@ Partial Public Class frmEventWaiter
 
                 Catch ex As ApplicationException
                     'checks have failed so handle the errors appropriately
-                    If Not CBool(pobjRules(intCurrentRuleLocation).Append) Then
+                    If String.IsNullOrEmpty(pobjRules(intCurrentRuleLocation).Append) OrElse String.Compare(pobjRules(intCurrentRuleLocation).Append, "False", True) = 0 Then
 
                         ' Set message to the user field name if passed in rule file,
                         '  otherwise use the Quote Werks item file field name
@@ -1125,7 +1126,7 @@ Partial Public Class frmEventWaiter
     Private Const MF_REMOVE As Integer = 4096&
     Private Const MF_DISABLED As Integer = 2
 
-    Private Declare Function RemoveMenu Lib "user32" (ByVal hMenu As IntPtr, ByVal nPosition As Integer, ByVal wFlags As Long) As IntPtr
+    Private Declare Function RemoveMenu Lib "user32" (ByVal hMenu As IntPtr, ByVal nPosition As Integer, ByVal wFlags As Integer) As IntPtr
     Private Declare Function GetSystemMenu Lib "user32" (ByVal hWnd As IntPtr, ByVal bRevert As Boolean) As IntPtr
     Private Declare Function GetMenuItemCount Lib "user32" (ByVal hMenu As IntPtr) As Integer
     Private Declare Function DrawMenuBar Lib "user32" (ByVal hwnd As IntPtr) As Boolean

@@ -138,9 +138,9 @@ Partial Public Class hitSageFunction
                         Select Case objInvoicePost.Header(doc.OverrideFieldsSales(i)).Type
 
                             Case Is = -6
-                                ' An empty or non-boolean value makes CBool throw, which abandons
-                                ' the whole invoice.
-                                If CBool(doc.OverrideValuesSales(i)) Then
+                                ' An empty or non-boolean value writes 0, as non-numeric text does
+                                ' for the number types.
+                                If Val(doc.OverrideValuesSales(i)) <> 0 OrElse String.Compare(doc.OverrideValuesSales(i), "True", True) = 0 Then
                                     objInvoicePost.Header(doc.OverrideFieldsSales(i)).Value = 1
                                 Else
                                     objInvoicePost.Header(doc.OverrideFieldsSales(i)).Value = 0
@@ -157,7 +157,7 @@ Partial Public Class hitSageFunction
 
                             Case Is = 8
                                 If IsNumeric(doc.OverrideValuesSales(i)) Then
-                                    objInvoicePost.Header(doc.OverrideFieldsSales(i)).Value = CSng(doc.OverrideValuesSales(i))
+                                    objInvoicePost.Header(doc.OverrideFieldsSales(i)).Value = CDbl(doc.OverrideValuesSales(i))
                                 Else
                                     objInvoicePost.Header(doc.OverrideFieldsSales(i)).Value = 0
                                 End If
@@ -257,18 +257,18 @@ Partial Public Class hitSageFunction
                             objLine.Text = doc.LineItems(i).SplitName
                             objLine.Fields.Item("QTY_ORDER").Value = CDbl(doc.LineItems(i).Quantity)
                             ' The nominal code is set only when it parses as a number above zero;
-                            ' otherwise the line keeps its default. A non-numeric code throws.
-                            If CDbl(doc.LineItems(i).SalesNominalCode) > 0 Then objLine.Fields.Item("NOMINAL_CODE").Value = doc.LineItems(i).SalesNominalCode
+                            ' otherwise, blank or non-numeric, the line keeps its default.
+                            If Val(doc.LineItems(i).SalesNominalCode) > 0 Then objLine.Fields.Item("NOMINAL_CODE").Value = doc.LineItems(i).SalesNominalCode
                         End If
                 End Select
             Next i
 
             If objInvoicePost.Update Then bDataChanged = True
 
-            ' Only in auto-number mode, and whether or not Update succeeded. The saved invoice is
+            ' Only in auto-number mode, and only once Update succeeded. The saved invoice is
             ' taken as one below the next number, e.g. GetNextNumber 1043 records SageSalesDocNo
             ' 1042, while iDocNo comes back as 1043.
-            If iDocNo = -1 Then
+            If bDataChanged AndAlso iDocNo = -1 Then
                 iDocNo = objInvoicePost.GetNextNumber
                 doc.SageSalesDocNo = iDocNo - 1
             End If

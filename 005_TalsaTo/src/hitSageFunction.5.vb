@@ -122,9 +122,9 @@ Partial Public Class hitSageFunction
                     If Not String.IsNullOrEmpty(doc.OverrideFieldsSales(i)) AndAlso (Not String.IsNullOrEmpty(doc.OverrideValuesSales(i)) Or doc.OverrideBlanksSales(i)) Then
                         iFieldType = oSage.Header(doc.OverrideFieldsSales(i)).Type
                         If iFieldType = -6 Then
-                            ' A value CBool cannot read raises an exception, which ends the whole
-                            ' credit in the error handler.
-                            If CBool(doc.OverrideValuesSales(i)) Then
+                            ' An empty or non-boolean value writes 0, as non-numeric text does
+                            ' for the number types.
+                            If Val(doc.OverrideValuesSales(i)) <> 0 OrElse String.Compare(doc.OverrideValuesSales(i), "True", True) = 0 Then
                                 oSage.Header(doc.OverrideFieldsSales(i)).Value = 1
                             Else
                                 oSage.Header(doc.OverrideFieldsSales(i)).Value = 0
@@ -139,7 +139,7 @@ Partial Public Class hitSageFunction
                             End If
                         ElseIf iFieldType = 8 Then
                             If IsNumeric(doc.OverrideValuesSales(i)) Then
-                                oSage.Header(doc.OverrideFieldsSales(i)).Value = CSng(doc.OverrideValuesSales(i))
+                                oSage.Header(doc.OverrideFieldsSales(i)).Value = CDbl(doc.OverrideValuesSales(i))
                             Else
                                 oSage.Header(doc.OverrideFieldsSales(i)).Value = 0
                             End If
@@ -303,7 +303,7 @@ Partial Public Class hitSageFunction
                             oLine.Fields.Item("QTY_ORDER").Value = doc.LineItems(i).Quantity
 
                             ' A nominal code of 0 or less leaves the field unset.
-                            If doc.LineItems(i).SalesNominalCode > 0 Then oLine.Fields.Item("NOMINAL_CODE").Value = doc.LineItems(i).SalesNominalCode
+                            If Val(doc.LineItems(i).SalesNominalCode) > 0 Then oLine.Fields.Item("NOMINAL_CODE").Value = doc.LineItems(i).SalesNominalCode
 
                         End If
 
@@ -311,12 +311,12 @@ Partial Public Class hitSageFunction
 
             Next
 
-            ' A failed update leaves the result False, but the next-number step below still runs.
+            ' A failed update leaves the result False, and the next-number step below is skipped.
             If oSage.Update Then CreateProductCredit = True
 
             ' The next number minus one is taken as this credit's number, so 1051 is stored as
             ' 1050. The caller also receives 1051 through iDocNo.
-            If iDocNo = -1 Then
+            If CreateProductCredit AndAlso iDocNo = -1 Then
                 iDocNo = oSage.GetNextNumber
                 doc.SageSalesDocNo = iDocNo - 1
             End If

@@ -168,7 +168,7 @@ Partial Public Class hitSageFunction
                         ' Specific formatting depending on the type of the UserDefinedField
                         If sedType = -6 Then
                             ' Checkbox
-                            If CBool(doc.OverrideValuesSales(lRow)) Then
+                            If Val(doc.OverrideValuesSales(lRow)) <> 0 OrElse String.Compare(doc.OverrideValuesSales(lRow), "True", True) = 0 Then
                                 oInvoice.Header(doc.OverrideFieldsSales(lRow)).Value = 1
                             Else
                                 oInvoice.Header(doc.OverrideFieldsSales(lRow)).Value = 0
@@ -183,7 +183,7 @@ Partial Public Class hitSageFunction
                         ElseIf sedType = 8 Then
                             'Currency
                             If IsNumeric(doc.OverrideValuesSales(lRow)) Then
-                                oInvoice.Header(doc.OverrideFieldsSales(lRow)).Value = CSng(doc.OverrideValuesSales(lRow))
+                                oInvoice.Header(doc.OverrideFieldsSales(lRow)).Value = CDbl(doc.OverrideValuesSales(lRow))
                             Else
                                 oInvoice.Header(doc.OverrideFieldsSales(lRow)).Value = 0
                             End If
@@ -296,7 +296,7 @@ Partial Public Class hitSageFunction
                             oItem.Fields.Item("QTY_ORDER").Value = CDbl(doc.LineItems(lRow).Quantity)
                             ' The nominal code is written only when it is above zero. Otherwise it
                             ' is not set here.
-                            If CDbl(doc.LineItems(lRow).SalesNominalCode) > 0 Then
+                            If Val(doc.LineItems(lRow).SalesNominalCode) > 0 Then
                                 oItem.Fields.Item("NOMINAL_CODE").Value = doc.LineItems(lRow).SalesNominalCode
                             End If
                         End If
@@ -311,12 +311,12 @@ Partial Public Class hitSageFunction
 
             'check iDocNo was passed over.
             'If so, this is partially a stock transfer process which must get an invoice no from Oasis to link into stock records
-            If iDocNo = -1 Then
+            If UpdateOK AndAlso iDocNo = -1 Then
                 iDocNo = oInvoice.GetNextNumber
                 ' GetNextNumber gives the number that will be issued next, so the invoice just
                 ' saved is taken as one below it. A return of 1043 stores 1042 on the document.
-                ' This runs only when the caller left iDocNo at its default of -1, and the caller
-                ' then gets back the next number, not the saved one.
+                ' This runs only for a saved invoice whose iDocNo the caller left at -1, and the
+                ' caller then gets back the next number, not the saved one.
                 doc.SageSalesDocNo = iDocNo - 1
             End If
 

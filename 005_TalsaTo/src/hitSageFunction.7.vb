@@ -148,7 +148,7 @@ Partial Public Class hitSageFunction
                             ' The override value is converted to Boolean and stored as 1 or 0.
                             Case -6 'Boolean
                                 'CR for additional logic to check for value or blank
-                                If doc.OverrideValuesSales(iIndex) Then
+                                If Val(doc.OverrideValuesSales(iIndex)) <> 0 OrElse String.Compare(doc.OverrideValuesSales(iIndex), "True", True) = 0 Then
                                     oSageHeader.Header(doc.OverrideFieldsSales(iIndex)).Value = 1
                                 Else
                                     oSageHeader.Header(doc.OverrideFieldsSales(iIndex)).Value = 0
@@ -166,7 +166,7 @@ Partial Public Class hitSageFunction
 
                             Case 8 'Single
                                 If IsNumeric(doc.OverrideValuesSales(iIndex)) Then
-                                    oSageHeader.Header(doc.OverrideFieldsSales(iIndex)).Value = CSng(doc.OverrideValuesSales(iIndex))
+                                    oSageHeader.Header(doc.OverrideFieldsSales(iIndex)).Value = CDbl(doc.OverrideValuesSales(iIndex))
                                 Else
                                     oSageHeader.Header(doc.OverrideFieldsSales(iIndex)).Value = 0
                                 End If
@@ -325,7 +325,7 @@ Partial Public Class hitSageFunction
 
                             ' The nominal code is set only when it is positive. Otherwise Sage's
                             ' own default for the line applies.
-                            If doc.LineItems(iIndex).SalesNominalCode > 0 Then
+                            If Val(doc.LineItems(iIndex).SalesNominalCode) > 0 Then
                                 oSageDetail.Fields.Item("NOMINAL_CODE").Value = doc.LineItems(iIndex).SalesNominalCode
                             End If
 
@@ -340,11 +340,11 @@ Partial Public Class hitSageFunction
                 CreateServiceCredit = True
             End If
 
-            ' The number is read back only when the caller left iDocNo at its default of -1. After
+            ' The number is read back only for a saved credit whose iDocNo was left at -1. After
             ' the post, iDocNo holds the next number Sage would issue, and SageSalesDocNo is set
             ' one lower. For example, if the next number is 1043, SageSalesDocNo becomes 1042. A
             ' forced number leaves SageSalesDocNo untouched.
-            If iDocNo = -1 Then
+            If CreateServiceCredit AndAlso iDocNo = -1 Then
                 'Return the document number
                 iDocNo = oSageHeader.GetNextNumber
 

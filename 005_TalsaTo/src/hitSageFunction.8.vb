@@ -172,12 +172,12 @@ Partial Public Class hitSageFunction
 
                         Dim o As Object = objSalesOrder.Header(doc.OverrideFieldsSales(iICount)).Type
                         ' The value is converted by the header field's Type code: -6 is written as
-                        ' 1 or 0, 4 and 5 as Integer, 8 as Single, 9 as Date and 12 as text cut to
+                        ' 1 or 0, 4 and 5 as Integer, 8 as Double, 9 as Date and 12 as text cut to
                         ' the field's Length. Any other type code is skipped. Non-numeric text
                         ' gives 0 and an unreadable date leaves the field unchanged.
                         If o = -6 Then
                             'boolean
-                            If CBool(doc.OverrideValuesSales(iICount)) Then
+                            If Val(doc.OverrideValuesSales(iICount)) <> 0 OrElse String.Compare(doc.OverrideValuesSales(iICount), "True", True) = 0 Then
                                 objSalesOrder.Header(doc.OverrideFieldsSales(iICount)).Value() = 1
                             Else
                                 objSalesOrder.Header(doc.OverrideFieldsSales(iICount)).Value() = 0
@@ -192,7 +192,7 @@ Partial Public Class hitSageFunction
                         ElseIf o = 8 Then
                             'single
                             If IsNumeric(doc.OverrideValuesSales(iICount)) Then
-                                objSalesOrder.Header(doc.OverrideFieldsSales(iICount)).Value() = CSng(doc.OverrideValuesSales(iICount))
+                                objSalesOrder.Header(doc.OverrideFieldsSales(iICount)).Value() = CDbl(doc.OverrideValuesSales(iICount))
                             Else
                                 objSalesOrder.Header(doc.OverrideFieldsSales(iICount)).Value() = 0
                             End If
@@ -344,9 +344,9 @@ Partial Public Class hitSageFunction
                             lineItem.Fields.Item("SERVICE_FLAG").Value = CType(2, Byte)
                             lineItem.Text = doc.LineItems(iICount).SplitName
                             lineItem.Fields.Item("QTY_ORDER").Value = CDbl(doc.LineItems(iICount).Quantity)
-                            ' CDbl throws on a non-numeric code, which aborts the order. Zero or
-                            ' negative leaves the nominal code unset.
-                            If CDbl(doc.LineItems(iICount).SalesNominalCode) > 0 Then
+                            ' A blank or non-numeric code, zero or negative leaves the nominal
+                            ' code unset.
+                            If Val(doc.LineItems(iICount).SalesNominalCode) > 0 Then
                                 lineItem.Fields.Item("NOMINAL_CODE").Value = doc.LineItems(iICount).SalesNominalCode
                             End If
                         End If
@@ -354,7 +354,7 @@ Partial Public Class hitSageFunction
                 End Select
             Next
 
-            ' A False from Update throws nothing, so the numbering step below still runs.
+            ' A False from Update throws nothing; the numbering step below then does not run.
             If objSalesOrder.Update Then
                 CreateProductSalesOrder = True
             End If
@@ -362,8 +362,7 @@ Partial Public Class hitSageFunction
             ' Only when the caller passed no number: GetNextNumber is read after Update and the
             ' saved order is taken to hold the number one below it. For example, a next number of
             ' 1043 stores 1042 in SageSalesDocNo, while iDocNo goes back to the caller as 1043.
-            ' This also runs when Update returned False.
-            If iDocNo = -1 Then
+            If CreateProductSalesOrder AndAlso iDocNo = -1 Then
                 'refresh the info
                 iDocNo = objSalesOrder.GetNextNumber
                 doc.SageSalesDocNo = iDocNo - 1

@@ -191,7 +191,7 @@ Partial Public Class hitSageFunction
                         ' the field's Length.
                         Select Case objDocument.Header(doc.OverrideFieldsPurchase(j)).Type
                             Case -6
-                                If doc.OverrideValuesPurchase(j) Then
+                                If Val(doc.OverrideValuesPurchase(j)) <> 0 OrElse String.Compare(doc.OverrideValuesPurchase(j), "True", True) = 0 Then
                                     objDocument.Header(doc.OverrideFieldsPurchase(j)).Value = 1
                                 Else
                                     objDocument.Header(doc.OverrideFieldsPurchase(j)).Value = 0
@@ -204,7 +204,7 @@ Partial Public Class hitSageFunction
                                 End If
                             Case 8
                                 If IsNumeric(doc.OverrideValuesPurchase(j)) Then
-                                    objDocument.Header(doc.OverrideFieldsPurchase(j)).Value = CSng(doc.OverrideValuesPurchase(j))
+                                    objDocument.Header(doc.OverrideFieldsPurchase(j)).Value = CDbl(doc.OverrideValuesPurchase(j))
                                 Else
                                     objDocument.Header(doc.OverrideFieldsPurchase(j)).Value = 0
                                 End If
@@ -285,10 +285,11 @@ Partial Public Class hitSageFunction
 
                             If bMCAccount Then
                                 ' Carriage is summed from the ShippingCost of written lines for
-                                ' this supplier only. The sum is used only when bOverWriteCarriage
-                                ' is False, and it is held in a Single, so it keeps about seven
-                                ' significant digits.
-                                lCarriageTotal += (doc.LineItems(i).ShippingCost * (doc.LineItems(iFirstSupplier).Vendor.ExchangeRate))
+                                ' this supplier only, in the document's currency: the carriage
+                                ' fields below convert it once. The sum is used only when
+                                ' bOverWriteCarriage is False, and it is held in a Single, so it
+                                ' keeps about seven significant digits.
+                                lCarriageTotal += doc.LineItems(i).ShippingCost
                             Else
                                 lCarriageTotal += doc.LineItems(i).ShippingCost
                             End If
@@ -342,7 +343,7 @@ Partial Public Class hitSageFunction
                                     If Not String.IsNullOrEmpty(doc.LineItems(i).OverrideFieldsPurchase(j)) AndAlso (Not String.IsNullOrEmpty(doc.LineItems(i).OverrideValuesPurchase(j)) Or doc.LineItems(i).OverrideBlanksPurchase(j) = True) Then
                                         Select Case objDetail.Fields.Item(doc.LineItems(i).OverrideFieldsPurchase(j)).Type
                                             Case -6
-                                                If doc.LineItems(i).OverrideValuesPurchase(j) Then
+                                                If Val(doc.LineItems(i).OverrideValuesPurchase(j)) <> 0 OrElse String.Compare(doc.LineItems(i).OverrideValuesPurchase(j), "True", True) = 0 Then
                                                     objDetail.Fields.Item(doc.LineItems(i).OverrideFieldsPurchase(j)).Value = 1
                                                 Else
                                                     objDetail.Fields.Item(doc.LineItems(i).OverrideFieldsPurchase(j)).Value = 0
@@ -355,7 +356,7 @@ Partial Public Class hitSageFunction
                                                 End If
                                             Case 8
                                                 If IsNumeric(doc.LineItems(i).OverrideValuesPurchase(j)) Then
-                                                    objDetail.Fields.Item(doc.LineItems(i).OverrideFieldsPurchase(j)).Value = CSng(doc.LineItems(i).OverrideValuesPurchase(j))
+                                                    objDetail.Fields.Item(doc.LineItems(i).OverrideFieldsPurchase(j)).Value = CDbl(doc.LineItems(i).OverrideValuesPurchase(j))
                                                 Else
                                                     objDetail.Fields.Item(doc.LineItems(i).OverrideFieldsPurchase(j)).Value = 0
                                                 End If
@@ -451,7 +452,7 @@ Partial Public Class hitSageFunction
                                 objDetail.Fields.Item("QTY_ORDER").Value = CDbl(doc.LineItems(i).Quantity)
                                 ' The nominal code is set only when it is positive, and is
                                 ' otherwise left unset.
-                                If doc.LineItems(i).PurchaseNominalCode > 0 Then
+                                If Val(doc.LineItems(i).PurchaseNominalCode) > 0 Then
                                     objDetail.Fields.Item("NOMINAL_CODE").Value = doc.LineItems(i).PurchaseNominalCode
                                 End If
                             End If
@@ -503,7 +504,7 @@ Partial Public Class hitSageFunction
             End If
 
             'the POP doc opens in Sage so get the doc number if it was autonumber - for eg emailing
-            If iDocNo = -1 Then
+            If bOK AndAlso iDocNo = -1 Then
                 iDocNo = objDocument.GetNextNumber - 1
             End If
 

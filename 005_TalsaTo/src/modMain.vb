@@ -982,7 +982,7 @@ Module modMain
                     If doc.ContactSoldAddress.OnHold Then
                         msg = "The Customer '" & IIf(String.IsNullOrEmpty(doc.ContactSoldAddress.CompanyName), "[Blank]", doc.ContactSoldAddress.CompanyName).ToString() & "' Account Status is 'On Hold'." & vbCrLf &
                         vbCrLf & "Do you want to continue?"
-                        bCreditApproved = (um.YesNoMessage(msg) = MsgBoxResult.Yes)
+                        bCreditApproved = bCreditApproved AndAlso (um.YesNoMessage(msg) = MsgBoxResult.Yes)
                     End If
                 End If
 
@@ -1480,7 +1480,7 @@ Module modMain
                 If Not String.IsNullOrEmpty(sNoteField) Then
                     sNoteField = sNoteField.Trim
                     sValue = QWApp.ParseMacroString(aryNoteValues(intCount2).Trim)
-                    sValue = QWApp.ParseMacroStringItem(aryNoteValues(intCount2).Trim, lngCnt)
+                    sValue = QWApp.ParseMacroStringItem(sValue, lngCnt)
                     bBlank = String.Compare(aryNoteBlanks(intCount2).Trim, "True", True) = 0
                     doc.LineItems(lngCnt).AddOverrideSales(sNoteField, sValue, bBlank)
                 End If
@@ -1500,7 +1500,7 @@ Module modMain
                 If Not String.IsNullOrEmpty(sNoteField) Then
                     sNoteField = sNoteField.Trim
                     sValue = QWApp.ParseMacroString(aryNoteValues(intCount2).Trim)
-                    sValue = QWApp.ParseMacroStringItem(aryNoteValues(intCount2).Trim, lngCnt)
+                    sValue = QWApp.ParseMacroStringItem(sValue, lngCnt)
                     bBlank = String.Compare(aryNoteBlanks(intCount2).Trim, "True", True) = 0
                     doc.LineItems(lngCnt).AddOverridePurchase(sNoteField, sValue, bBlank)
                 End If
@@ -1822,8 +1822,8 @@ Module modMain
                     doc.ContactSoldAddress.CompanyID = QWApp.GetActiveDocValue(confMain.GetOption("SageCustAccountQWField"))
                 End If
 
-                blnRetVal = True
                 doc.ExchangeRate = CDbl(QWApp.GetActiveDocValue("ExchangeRate"))
+                blnRetVal = True
             End If
 
         Catch hex As ApplicationException

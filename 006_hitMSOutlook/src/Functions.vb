@@ -71,9 +71,10 @@ Inherits hit.MSOutlook.Connection
             oTable.Columns.Add("Name")
             objList.Tables.Add(oTable)
             oFolder = FolderGet(strFolderName)
-            ' Every item in the folder is cast to ContactItem. An item of another type raises an
-            ' exception, which ends the loop and goes to ErrorHandler.
-            For Each c As Outlook.ContactItem In oFolder.Items
+            ' Only the folder's contacts are listed: an item of another type, such as a
+            ' distribution list, is skipped.
+            For Each c As Object In oFolder.Items
+                If Not TypeOf c Is Outlook.ContactItem Then Continue For
                 dr = objList.Tables("List").NewRow
                 ' A built-in property is tried first, then a user-defined one with the same name.
                 ' If both yield Nothing, the column stays DBNull.
@@ -84,7 +85,7 @@ Inherits hit.MSOutlook.Connection
                 If IsNothing(col) Then col = c.UserProperties(strFieldName)
                 If Not IsNothing(col) Then dr.Item("Name") = col.Value
                 ' The row is added even when both columns are empty, so there is one row per
-                ' folder item.
+                ' contact.
                 objList.Tables("List").Rows.Add(dr)
             Next
             ContactGetList = objList
@@ -128,32 +129,34 @@ Inherits hit.MSOutlook.Connection
         ' blnConnected is True only when this call opened the session itself. A session the caller
         ' already opened is left open at the end.
         If m_connected = False Then blnConnected = Connect()
-        Dim objMail As Object = m_app.CreateItem(Outlook.OlItemType.olMailItem)
-        objMail.To = strTo
-        objMail.CC = strCC
-        objMail.BCC = strBCC
-        objMail.Subject = strSubject
-        If blnHTML = True Then
-            objMail.BodyFormat = Outlook.OlBodyFormat.olFormatHTML
-            ' strBody is inserted unescaped inside the BODY tags, so it must already be HTML
-            ' markup.
-            objMail.HTMLBody = "<HTML><BODY>" & strBody & "</BODY></HTML>"
-        Else
-            objMail.Body = strBody
-        End If
-        If Not String.IsNullOrEmpty(strFilename) Then
-            objMail.Attachments.Add(strFilename, , strBody.Length, strDisplayname)
-        End If
-        ' True is returned either way, so the result does not confirm that the mail was delivered.
-        If blnDisplaySend = True Then
-            objMail.Display()
-        Else
-            objMail.Send()
-        End If
-        ' There is no Try here. Any exception above skips this line and the Disconnect below.
-        EmailSend = True
-        objMail = Nothing
-        If blnConnected = True Then Disconnect()
+        Try
+            Dim objMail As Object = m_app.CreateItem(Outlook.OlItemType.olMailItem)
+            objMail.To = strTo
+            objMail.CC = strCC
+            objMail.BCC = strBCC
+            objMail.Subject = strSubject
+            If blnHTML = True Then
+                objMail.BodyFormat = Outlook.OlBodyFormat.olFormatHTML
+                ' strBody is inserted unescaped inside the BODY tags, so it must already be HTML
+                ' markup.
+                objMail.HTMLBody = "<HTML><BODY>" & strBody & "</BODY></HTML>"
+            Else
+                objMail.Body = strBody
+            End If
+            If Not String.IsNullOrEmpty(strFilename) Then
+                objMail.Attachments.Add(strFilename, , strBody.Length, strDisplayname)
+            End If
+            ' True is returned either way, so the result does not confirm that the mail was delivered.
+            If blnDisplaySend = True Then
+                objMail.Display()
+            Else
+                objMail.Send()
+            End If
+            EmailSend = True
+            objMail = Nothing
+        Finally
+            If blnConnected = True Then Disconnect()
+        End Try
     End Function
 
 #End Region

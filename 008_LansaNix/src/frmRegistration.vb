@@ -186,7 +186,7 @@ Public Class frmRegistration
                 Numlines = Numlines - 1
             End While
 
-            Using sw As IO.StreamWriter = IO.File.AppendText(quoteWerksMenuFileName & ".new")
+            Using sw As IO.StreamWriter = IO.File.CreateText(quoteWerksMenuFileName & ".new")
                 For lines = 0 To y - 1
                     sw.WriteLine(ResultArray(lines))
                 Next  'Write each line in Array

@@ -6,7 +6,7 @@
 '     <Contact EntryID="1" FullName="Ann Lee" CompanyName="Lee Ltd" Email1Address="ann@lee.example"/>
 '   </Folder></Folder></Outlook>
 ' Each contact attribute is a built-in property; a child <UserProperty Name="..." Value="..."/> is
-' a user-defined one. A sent mail is written to Outlook\Sent, a displayed one to
+' a user-defined one. A <DistList/> is a distribution list, an item that is no contact. A sent mail is written to Outlook\Sent, a displayed one to
 ' Outlook\Displayed, one text file each.
 Imports System.IO
 Imports System.Xml.Linq
@@ -104,9 +104,12 @@ Namespace Microsoft.Office.Interop.Outlook
 
         Public ReadOnly Property Items As IEnumerable
             Get
-                Return m_element.Elements("Contact").Select(Function(x) New ContactItem(x)).ToList()
+                Return m_element.Elements().Where(Function(x) x.Name <> "Folder").Select(Function(x) If(x.Name = "Contact", New ContactItem(x), CObj(New DistListItem))).ToList()
             End Get
         End Property
+    End Class
+
+    Public Class DistListItem
     End Class
 
     Public Class ContactItem
