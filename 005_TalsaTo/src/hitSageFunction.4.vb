@@ -140,7 +140,7 @@ Partial Public Class hitSageFunction
                             Case Is = -6
                                 ' An empty or non-boolean value writes 0, as non-numeric text does
                                 ' for the number types.
-                                If Val(doc.OverrideValuesSales(i)) <> 0 OrElse String.Compare(doc.OverrideValuesSales(i), "True", True) = 0 Then
+                                If OverrideIsSet(doc.OverrideValuesSales(i)) Then
                                     objInvoicePost.Header(doc.OverrideFieldsSales(i)).Value = 1
                                 Else
                                     objInvoicePost.Header(doc.OverrideFieldsSales(i)).Value = 0

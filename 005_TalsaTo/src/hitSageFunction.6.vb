@@ -168,7 +168,7 @@ Partial Public Class hitSageFunction
                         ' Specific formatting depending on the type of the UserDefinedField
                         If sedType = -6 Then
                             ' Checkbox
-                            If Val(doc.OverrideValuesSales(lRow)) <> 0 OrElse String.Compare(doc.OverrideValuesSales(lRow), "True", True) = 0 Then
+                            If OverrideIsSet(doc.OverrideValuesSales(lRow)) Then
                                 oInvoice.Header(doc.OverrideFieldsSales(lRow)).Value = 1
                             Else
                                 oInvoice.Header(doc.OverrideFieldsSales(lRow)).Value = 0

@@ -148,7 +148,7 @@ Partial Public Class hitSageFunction
                             ' The override value is converted to Boolean and stored as 1 or 0.
                             Case -6 'Boolean
                                 'CR for additional logic to check for value or blank
-                                If Val(doc.OverrideValuesSales(iIndex)) <> 0 OrElse String.Compare(doc.OverrideValuesSales(iIndex), "True", True) = 0 Then
+                                If OverrideIsSet(doc.OverrideValuesSales(iIndex)) Then
                                     oSageHeader.Header(doc.OverrideFieldsSales(iIndex)).Value = 1
                                 Else
                                     oSageHeader.Header(doc.OverrideFieldsSales(iIndex)).Value = 0

@@ -177,7 +177,7 @@ Partial Public Class hitSageFunction
                         ' gives 0 and an unreadable date leaves the field unchanged.
                         If o = -6 Then
                             'boolean
-                            If Val(doc.OverrideValuesSales(iICount)) <> 0 OrElse String.Compare(doc.OverrideValuesSales(iICount), "True", True) = 0 Then
+                            If OverrideIsSet(doc.OverrideValuesSales(iICount)) Then
                                 objSalesOrder.Header(doc.OverrideFieldsSales(iICount)).Value() = 1
                             Else
                                 objSalesOrder.Header(doc.OverrideFieldsSales(iICount)).Value() = 0

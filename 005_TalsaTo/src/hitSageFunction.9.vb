@@ -191,7 +191,7 @@ Partial Public Class hitSageFunction
                         ' the field's Length.
                         Select Case objDocument.Header(doc.OverrideFieldsPurchase(j)).Type
                             Case -6
-                                If Val(doc.OverrideValuesPurchase(j)) <> 0 OrElse String.Compare(doc.OverrideValuesPurchase(j), "True", True) = 0 Then
+                                If OverrideIsSet(doc.OverrideValuesPurchase(j)) Then
                                     objDocument.Header(doc.OverrideFieldsPurchase(j)).Value = 1
                                 Else
                                     objDocument.Header(doc.OverrideFieldsPurchase(j)).Value = 0
@@ -343,7 +343,7 @@ Partial Public Class hitSageFunction
                                     If Not String.IsNullOrEmpty(doc.LineItems(i).OverrideFieldsPurchase(j)) AndAlso (Not String.IsNullOrEmpty(doc.LineItems(i).OverrideValuesPurchase(j)) Or doc.LineItems(i).OverrideBlanksPurchase(j) = True) Then
                                         Select Case objDetail.Fields.Item(doc.LineItems(i).OverrideFieldsPurchase(j)).Type
                                             Case -6
-                                                If Val(doc.LineItems(i).OverrideValuesPurchase(j)) <> 0 OrElse String.Compare(doc.LineItems(i).OverrideValuesPurchase(j), "True", True) = 0 Then
+                                                If OverrideIsSet(doc.LineItems(i).OverrideValuesPurchase(j)) Then
                                                     objDetail.Fields.Item(doc.LineItems(i).OverrideFieldsPurchase(j)).Value = 1
                                                 Else
                                                     objDetail.Fields.Item(doc.LineItems(i).OverrideFieldsPurchase(j)).Value = 0

@@ -62,6 +62,14 @@ Partial Public Class hitSageFunction
             Return m_ProductCheckRequired
         End Get
     End Property
+
+    ''' <summary>
+    ''' A Boolean override value: "True" in any case or a non-zero number is set; an empty or any
+    ''' other value is not.
+    ''' </summary>
+    Private Shared Function OverrideIsSet(ByVal sValue As String) As Boolean
+        Return Val(sValue) <> 0 OrElse String.Compare(sValue, "True", True) = 0
+    End Function
 #End Region
 
 End Class

@@ -6,8 +6,8 @@
 '     <Contact EntryID="1" FullName="Ann Lee" CompanyName="Lee Ltd" Email1Address="ann@lee.example"/>
 '   </Folder></Folder></Outlook>
 ' Each contact attribute is a built-in property; a child <UserProperty Name="..." Value="..."/> is
-' a user-defined one. A <DistList/> is a distribution list, an item that is no contact. A sent mail is written to Outlook\Sent, a displayed one to
-' Outlook\Displayed, one text file each.
+' a user-defined one. A <DistList/> is a distribution list, an item that is no contact. A sent
+' mail is written to Outlook\Sent, a displayed one to Outlook\Displayed, one text file each.
 Imports System.IO
 Imports System.Xml.Linq
 
