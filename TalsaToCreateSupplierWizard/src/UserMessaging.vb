@@ -12,17 +12,13 @@ Module UserMessaging
     End Sub
 
     Public Function YesNoMessage(ByRef msg As String) As MsgBoxResult
-        Dim ret As MsgBoxResult
         ' With only Yes and No buttons, the result is MsgBoxResult.Yes or MsgBoxResult.No.
-        ret = MsgBox(msg, MsgBoxStyle.Question + MsgBoxStyle.YesNo, My.Application.Info.ProductName)
-        Return ret
+        Return MsgBox(msg, MsgBoxStyle.Question + MsgBoxStyle.YesNo, My.Application.Info.ProductName)
     End Function
 
     Public Function YesNoMessage(ByRef msg As String, ByRef defaultButton As MsgBoxStyle) As MsgBoxResult
-        Dim ret As MsgBoxResult
         ' defaultButton is summed into the style flags, so pass a DefaultButton value such as
         ' MsgBoxStyle.DefaultButton2.
-        ret = MsgBox(msg, MsgBoxStyle.Question + MsgBoxStyle.YesNo + defaultButton, My.Application.Info.ProductName)
-        Return ret
+        Return MsgBox(msg, MsgBoxStyle.Question + MsgBoxStyle.YesNo + defaultButton, My.Application.Info.ProductName)
     End Function
 End Module

@@ -121,7 +121,7 @@ Public Class frmSupplierWizard
 
     End Sub
 
-    Private Sub frmProductWizard_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmSupplierWizard_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         If bShowCloseMsg Then
             Dim bIfEnteredDetails As Boolean
@@ -138,7 +138,7 @@ Public Class frmSupplierWizard
         End If
     End Sub
 
-    Private Sub frmProductWizard_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmSupplierWizard_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Try
             Dim NewSplash As New TalsaToSplash
@@ -257,7 +257,7 @@ Public Class frmSupplierWizard
         End If
     End Sub
 
-    Private Sub pan7_Complete_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles pan10_Complete.VisibleChanged
+    Private Sub pan10_Complete_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles pan10_Complete.VisibleChanged
         ' Next is off only on the complete page and comes back as soon as that page is hidden.
         If sender.Visible Then
             btnNext.Enabled = False
