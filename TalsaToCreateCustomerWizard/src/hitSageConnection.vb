@@ -173,15 +173,15 @@ Public Class hitSageConnection
 
                 ws.Read(Index)
 
-                ' sCodeCode receives the name and sCodeName the code, so each entry reads "name -
-                ' code" and Right$(text, 2) later recovers the two-letter code.
-                sCodeCode = ws.Fields.Item("COUNTRY_NAME").Value
-                sCodeName = ws.Fields.Item("COUNTRY_CODE").Value
+                ' Each entry reads "name - code", so Right$(text, 2) later recovers the
+                ' two-letter code.
+                sCodeName = ws.Fields.Item("COUNTRY_NAME").Value
+                sCodeCode = ws.Fields.Item("COUNTRY_CODE").Value
 
                 iCtr += 1
                 ReDim Preserve aData(iCtr)
 
-                aData(iCtr) = IIf(String.IsNullOrEmpty(sCodeCode), "", sCodeCode) & " - " & IIf(String.IsNullOrEmpty(sCodeName), "", sCodeName)
+                aData(iCtr) = IIf(String.IsNullOrEmpty(sCodeName), "", sCodeName) & " - " & IIf(String.IsNullOrEmpty(sCodeCode), "", sCodeCode)
 
             Next
 
@@ -368,7 +368,7 @@ Public Class hitSageConnection
     ''' <summary>
     ''' Returns "" when no record matches.
     ''' </summary>
-    Protected Function GetAccountByName(ByRef oSalesRecord As Object, ByRef sName As String) As String
+    Protected Function GetAccountByName(ByRef oRecord As Object, ByRef sName As String) As String
 
         Dim i As Integer
         Dim bFound As Boolean = False
@@ -379,13 +379,13 @@ Public Class hitSageConnection
 
             ' The record may have been left on another row by an earlier Find, so the scan starts
             ' from the first row.
-            oSalesRecord.MoveFirst()
+            oRecord.MoveFirst()
 
-            For i = 1 To oSalesRecord.Count
+            For i = 1 To oRecord.Count
 
                 ' Names are compared case-insensitively against the first 60 characters, the same
                 ' cut used when NAME is written.
-                If StrComp(oSalesRecord.Fields.Item("NAME").Value, Left$(sName, 60), CompareMethod.Text) = 0 Then
+                If StrComp(oRecord.Fields.Item("NAME").Value, Left$(sName, 60), CompareMethod.Text) = 0 Then
 
                     bFound = True
 
@@ -395,11 +395,11 @@ Public Class hitSageConnection
 
                 ' MoveNext comes after the check so that, on Exit For, the record is still on the
                 ' match and ACCOUNT_REF below belongs to it.
-                oSalesRecord.MoveNext()
+                oRecord.MoveNext()
 
             Next
 
-            If bFound Then GetAccountByName = oSalesRecord.Fields.Item("ACCOUNT_REF").Value
+            If bFound Then GetAccountByName = oRecord.Fields.Item("ACCOUNT_REF").Value
 
         Catch e As Exception
 
