@@ -121,7 +121,7 @@ Public Class Document
 
         'This method builds the Document from the QuoteWerks Document
 
-        Dim intTempNominalID As Integer
+        Dim intLineType As Integer
         Dim intLineID As Integer
         Dim strTemp As String
         Dim blnProgressVisible As Boolean = pro.Visible
@@ -391,12 +391,12 @@ Public Class Document
             ' line is added.
             intMultiLine = Nothing
             ' The line type is read into the integer variable and drives the Select below.
-            intTempNominalID = CInt(QWApp.ItemFunctions.LineItemGetValue(intActualQWLineNo, "LineType"))
+            intLineType = CInt(QWApp.ItemFunctions.LineItemGetValue(intActualQWLineNo, "LineType"))
             ' Each pass grows the array by one slot and intSageLineCount indexes that slot. An
             ' ExtraProductInfo line takes a second slot in the same pass.
             If AddLine() Then
 
-                Select Case intTempNominalID
+                Select Case intLineType
                     Case hitLineType.ProductService
                         m_lineItems(intSageLineCount) = New ProductLineItem(QWApp, intActualQWLineNo, setup, m_selectedLineItemsList, Me, intMultiLine)
 
@@ -1216,18 +1216,18 @@ Public Class Document
 
         Dim sTemp As String
         Dim intCount As Integer
-        Dim blnVendorExists As Boolean
+        Dim blnAddVendor As Boolean
 
         AddVendor = False
         Try
-            blnVendorExists = True
+            blnAddVendor = True
             For intCount = 0 To m_numVendors - 1
                 If String.Compare(m_vendors(intCount), sVendor, True) = 0 Then
-                    blnVendorExists = False
+                    blnAddVendor = False
                     Exit For
                 End If
             Next
-            If blnVendorExists Then
+            If blnAddVendor Then
                 ReDim Preserve m_vendors(m_numVendors)
                 ReDim Preserve m_sagePurchaseDocNo(m_numVendors)
                 m_vendors(m_numVendors) = sVendor
@@ -1283,18 +1283,18 @@ Public Class Document
 
         Dim sTemp As String
         Dim intCount As Integer
-        Dim blnOverrideExists As Boolean
+        Dim blnAddOverride As Boolean
 
         AddOverrideSales = False
         Try
-            blnOverrideExists = True
+            blnAddOverride = True
             For intCount = 0 To m_numOverridesSales - 1
                 If String.Compare(m_overrideFieldsSales(intCount), sField, True) = 0 Then
-                    blnOverrideExists = False
+                    blnAddOverride = False
                     Exit For
                 End If
             Next
-            If blnOverrideExists Then
+            If blnAddOverride Then
                 ReDim Preserve m_overrideFieldsSales(m_numOverridesSales)
                 ReDim Preserve m_overrideValuesSales(m_numOverridesSales)
                 ReDim Preserve m_overrideBlanksSales(m_numOverridesSales)
@@ -1328,18 +1328,18 @@ Public Class Document
 
         Dim sTemp As String
         Dim intCount As Integer
-        Dim blnOverrideExists As Boolean
+        Dim blnAddOverride As Boolean
 
         AddOverridePurchase = False
         Try
-            blnOverrideExists = True
+            blnAddOverride = True
             For intCount = 0 To m_numOverridesPurchase - 1
                 If String.Compare(m_overrideFieldsPurchase(intCount), sField, True) = 0 Then
-                    blnOverrideExists = False
+                    blnAddOverride = False
                     Exit For
                 End If
             Next
-            If blnOverrideExists Then
+            If blnAddOverride Then
                 ReDim Preserve m_overrideFieldsPurchase(m_numOverridesPurchase)
                 ReDim Preserve m_overrideValuesPurchase(m_numOverridesPurchase)
                 ReDim Preserve m_overrideBlanksPurchase(m_numOverridesPurchase)

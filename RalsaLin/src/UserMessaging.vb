@@ -44,8 +44,7 @@ Module UserMessaging
 
         ' No default-button flag is set, so Yes is the default and Enter accepts; the call blocks
         ' until the user picks Yes or No.
-        Dim userResult As MsgBoxResult = MsgBox(msg, MsgBoxStyle.YesNo + MsgBoxStyle.Question, My.Application.Info.ProductName)
-        Return userResult
+        Return MsgBox(msg, MsgBoxStyle.YesNo + MsgBoxStyle.Question, My.Application.Info.ProductName)
 
     End Function
 #End Region
@@ -58,8 +57,7 @@ Module UserMessaging
 
         ' The defaultButton value is added to the other flags, so pass only DefaultButton1 (Yes,
         ' value zero) or DefaultButton2 (No); DefaultButton2 lets Enter decline.
-        Dim userResult As MsgBoxResult = MsgBox(msg, MsgBoxStyle.YesNo + MsgBoxStyle.Question + defaultButton, My.Application.Info.ProductName)
-        Return userResult
+        Return MsgBox(msg, MsgBoxStyle.YesNo + MsgBoxStyle.Question + defaultButton, My.Application.Info.ProductName)
 
     End Function
 #End Region

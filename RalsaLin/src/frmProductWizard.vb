@@ -66,10 +66,8 @@ Public Class frmProductWizard
     Dim strMessage As String
 
     Try
-      Dim oSDO As hitSageProduct = pobjSDO
-
       ' The update values are passed as configured, with no macro expansion against a quote line.
-      If oSDO.CreateProduct(Me, pobjSetup.ProductWizardUpdateEnabled, pstrUpdateFields, pstrUpdateValues, pstrUpdateAppend, pobjSetup.ProductWizardUpdateAppendSep) Then
+      If pobjSDO.CreateProduct(Me, pobjSetup.ProductWizardUpdateEnabled, pstrUpdateFields, pstrUpdateValues, pstrUpdateAppend, pobjSetup.ProductWizardUpdateAppendSep) Then
         strMessage = "The new product was successfully created in Sage." & vbNewLine & _
             vbNewLine & "Would you like to use these details and create another product in Sage?"
         If YesNoMessage(strMessage) = MsgBoxResult.Yes Then
@@ -130,7 +128,7 @@ Public Class frmProductWizard
         Dim blnHasNonStd As Boolean = False
         Dim blnHasString As Boolean = False
         Dim strIOString As String = ""
-        Dim oOrderVariables As Object = Nothing
+        Dim oQWApp As Object = Nothing
         Dim objDocument As Document = Nothing
         ' New String(n) {} has n + 1 elements, so this matches pstrUpdateValues index for index.
         Dim strUpdateValues() As String = New String(pstrUpdateValues.GetUpperBound(0)) {}
@@ -145,12 +143,12 @@ Public Class frmProductWizard
         Me.txtCode.Text = ""
         Me.txtDescription.Text = ""
 
-        blnProceed = QWConnect(oOrderVariables)
+        blnProceed = QWConnect(oQWApp)
 
         If blnProceed Then
           Try
             'Load Document
-            objDocument = New Document(oOrderVariables, pobjSetup, oLoadStatus.proSubProcess, pobjSDO)
+            objDocument = New Document(oQWApp, pobjSetup, oLoadStatus.proSubProcess, pobjSDO)
           Catch ex As Exception
             blnProceed = False
             strMessage = "Fatal Error loading the document to memory." & vbNewLine & vbNewLine & ex.Message
@@ -189,13 +187,13 @@ Public Class frmProductWizard
 
         Dim objSupplier As Contact
         Dim blnVendorSearchOK As Boolean
-        Dim blnFound As Boolean
+        Dim blnSearchByName As Boolean
         Dim blnVendorsOK As Boolean = True
 
         If blnProceed AndAlso pobjSetup.ProductWizardLoadSupplier Then
           For intVendorLoop As Integer = 0 To objDocument.NumVendors - 1
             objSupplier = New Contact
-            blnFound = True
+            blnSearchByName = True
             oLoadStatus.lblTalsaTo.Text = "Product Suppliers Info from QuoteWerks..."
             oLoadStatus.lblTalsaTo.Refresh()
 
@@ -233,8 +231,8 @@ Public Class frmProductWizard
               Else
                 'Using the name
                 blnVendorsOK = oQWDBFunc.GetSupplierInfo(objSupplier, objDocument.Vendors(intVendorLoop), "AccountNumber")
-                ' Clearing the account makes the Sage reference check fail, which leaves blnFound
-                ' True and forces a name search in Sage.
+                ' Clearing the account makes the Sage reference check fail, which leaves
+                ' blnSearchByName True and forces a name search in Sage.
                 objSupplier.CompanyAccount = ""
               End If
 
@@ -261,24 +259,25 @@ Public Class frmProductWizard
                 blnVendorSearchOK = pobjSDO.CheckSupplierAccount(objSupplier.CompanyAccount)
                 If blnVendorSearchOK Then
                   ' The reference already exists in Sage, so the name search below is not needed.
-                  blnFound = False
+                  blnSearchByName = False
                 ElseIf Not String.IsNullOrEmpty(objSupplier.CompanyAccount) Then
                   ' This retries with the reference upper-cased, in case it is held in a different
                   ' case in QuoteWerks.
                   objSupplier.CompanyAccount = objSupplier.CompanyAccount.ToUpper
                   blnVendorSearchOK = pobjSDO.CheckSupplierAccount(objSupplier.CompanyAccount)
-                  blnFound = Not blnVendorSearchOK
+                  blnSearchByName = Not blnVendorSearchOK
                 End If
                 If Not blnVendorSearchOK And pobjSetup.SupplierAccRefInQW Then
                   strMessage = "The specified Supplier Account Reference '" & IIf(String.IsNullOrEmpty(objSupplier.CompanyAccount), "[Blank]", objSupplier.CompanyAccount) & "' could not be found in the Sage Accounts." & vbNewLine & _
                                vbNewLine & "Would you like TalsaTo to search for the Account Reference using the Company Name?"
-                  blnFound = (YesNoMessage(strMessage) = MsgBoxResult.Yes)
-                  ' The reference is cleared whatever the answer. If the answer is No, blnFound is
-                  ' False, so no account is set and the vendor is reported as missing in Sage.
+                  blnSearchByName = (YesNoMessage(strMessage) = MsgBoxResult.Yes)
+                  ' The reference is cleared whatever the answer. If the answer is No,
+                  ' blnSearchByName is False, so no account is set and the vendor is reported as
+                  ' missing in Sage.
                   objSupplier.CompanyAccount = ""
                 End If
               End If
-              If blnFound Then
+              If blnSearchByName Then
                 'Fast Search Sage Account Code using the Company name
                 oLoadStatus.lblTalsaTo.Text = "Product Suppliers fast search in Sage..."
                 oLoadStatus.lblTalsaTo.Refresh()
@@ -380,7 +379,7 @@ Public Class frmProductWizard
                 ' intProductLoop still holds the first selected line here, so overrides are parsed
                 ' for that line. ValidateProduct then checks the same values the first create will
                 ' use.
-                strParsedValue = ParseMacroString(oOrderVariables, pobjSetup.AdvWizOverProdValues(intOverrideLoop), objDocument.LineItems(intProductLoop).LineNumber - 1)
+                strParsedValue = ParseMacroString(oQWApp, pobjSetup.AdvWizOverProdValues(intOverrideLoop), objDocument.LineItems(intProductLoop).LineNumber - 1)
 
                 ' An empty parsed value is applied only when blanks are allowed for that override,
                 ' which lets a setting clear a field.
@@ -462,7 +461,7 @@ Public Class frmProductWizard
                 For intOverrideLoop = 0 To pobjSetup.NumOverrideFields - 1
                   strSageField = pobjSetup.AdvWizOverProdFields(intOverrideLoop)
                   If Not String.IsNullOrEmpty(strSageField) Then
-                    strParsedValue = ParseMacroString(oOrderVariables, pobjSetup.AdvWizOverProdValues(intOverrideLoop), objDocument.LineItems(intProductLoop).LineNumber - 1)
+                    strParsedValue = ParseMacroString(oQWApp, pobjSetup.AdvWizOverProdValues(intOverrideLoop), objDocument.LineItems(intProductLoop).LineNumber - 1)
 
                     If Not String.IsNullOrEmpty(strParsedValue) Or pobjSetup.AdvWizOverProdBlanks(intOverrideLoop) Then
                       strSageFormName = ""
@@ -492,7 +491,7 @@ Public Class frmProductWizard
                   ' The expanded values go into the local copy so that pstrUpdateValues keeps its
                   ' macro templates for the next line. strUpdateValues has the same bounds.
                   For intUpdateLoop As Integer = pstrUpdateValues.GetLowerBound(0) To pstrUpdateValues.GetUpperBound(0)
-                    strUpdateValues(intUpdateLoop) = ParseMacroString(oOrderVariables, pstrUpdateValues(intUpdateLoop), objDocument.LineItems(intProductLoop).LineNumber - 1)
+                    strUpdateValues(intUpdateLoop) = ParseMacroString(oQWApp, pstrUpdateValues(intUpdateLoop), objDocument.LineItems(intProductLoop).LineNumber - 1)
                   Next intUpdateLoop
                 End If
 
@@ -748,14 +747,14 @@ Public Class frmProductWizard
         'Category
         Dim strCatList() As String = pobjSDO.GetStockCategoryData
         Me.cboCategory.Items.Clear()
-        Me.cboCategory.Items.AddRange(CType(strCatList, Object()))
+        Me.cboCategory.Items.AddRange(strCatList)
         'Set usefull defaults
         Me.cboCategory.SelectedIndex = 0
 
         'Department
         strCatList = pobjSDO.GetDepartmentData
         Me.cboDepartment.Items.Clear()
-        Me.cboDepartment.Items.AddRange(CType(strCatList, Object()))
+        Me.cboDepartment.Items.AddRange(strCatList)
         'Set usefull defaults
         Me.cboDepartment.SelectedIndex = 0
 
@@ -772,29 +771,29 @@ Public Class frmProductWizard
         'Purchase Nominal Codes
         strCatList = pobjSDO.GetNominalAccountData
         Me.cboPurchaseNominalCode.Items.Clear()
-        Me.cboPurchaseNominalCode.Items.AddRange(CType(strCatList, Object()))
+        Me.cboPurchaseNominalCode.Items.AddRange(strCatList)
 
         'Set usefull defaults
-        Me.cboPurchaseNominalCode.Text = CStr(5000)
+        Me.cboPurchaseNominalCode.Text = "5000"
         If Me.cboPurchaseNominalCode.SelectedIndex < 0 Then Me.cboPurchaseNominalCode.SelectedIndex = 0
 
         'Sales Nominal Codes
         Me.cboSalesNominalCode.Items.Clear()
         ' This reuses the nominal account list fetched for purchases.
-        Me.cboSalesNominalCode.Items.AddRange(CType(strCatList, Object()))
+        Me.cboSalesNominalCode.Items.AddRange(strCatList)
 
         'Set usefull defaults
-        Me.cboSalesNominalCode.Text = CStr(4000)
+        Me.cboSalesNominalCode.Text = "4000"
         If Me.cboSalesNominalCode.SelectedIndex < 0 Then Me.cboSalesNominalCode.SelectedIndex = 0
 
         'Purchase Account Codes
         strCatList = pobjSDO.GetSupplierAccountData
         Me.cboSupplierAccount.Items.Clear()
-        Me.cboSupplierAccount.Items.AddRange(CType(strCatList, Object()))
+        Me.cboSupplierAccount.Items.AddRange(strCatList)
         'Tax Codes
         strCatList = pobjSDO.GetTaxCodeData
         Me.cboTaxCode.Items.Clear()
-        Me.cboTaxCode.Items.AddRange(CType(strCatList, Object()))
+        Me.cboTaxCode.Items.AddRange(strCatList)
         'Set usefull defaults
         Me.cboTaxCode.SelectedIndex = 1
       End If
