@@ -240,7 +240,7 @@ Public Class frmStockAdj
             For lngQWLine = 0 To (objQWApp.ItemFunctions.LineItemCount - 1)
                 ' Only LineType 1 (Product/Service) lines are considered. All other line types are
                 ' skipped.
-                If CInt(objQWApp.ItemFunctions.LineItemGetValue(lngQWLine, "LineType")) = 1 Then
+                If CInt(objQWApp.ItemFunctions.LineItemGetValue(lngQWLine, "LineType")) = hit.qwLineType.ProductService Then
                     ' Line Item is a Product/Service
                     blnAddLineItem = False
                     sngQuantityvalue = 0
@@ -273,8 +273,8 @@ Public Class frmStockAdj
                         strQWLineValue = objQWApp.ItemFunctions.LineItemGetValue(lngQWLine, "LineAttributes")
                         ' LineAttributes is tested as bit flags, so one value can set both.
                         ' Example: 5 marks the line as both excluded from totals and not printed.
-                        If (CInt(strQWLineValue) And 1) = 1 Then blnExcludeLineItem = True   ' Exclude Item from Totals
-                        If (CInt(strQWLineValue) And 4) = 4 Then blnDontPrintLineItem = True ' Don't Print Item
+                        If (CInt(strQWLineValue) And hit.qwLineAttribute.Exclude) = hit.qwLineAttribute.Exclude Then blnExcludeLineItem = True   ' Exclude Item from Totals
+                        If (CInt(strQWLineValue) And hit.qwLineAttribute.DontPrint) = hit.qwLineAttribute.DontPrint Then blnDontPrintLineItem = True ' Don't Print Item
 
                         strQWLineValue = objQWApp.ItemFunctions.LineItemGetValue(lngQWLine, strQuantity)
                         If IsNumeric(strQWLineValue) Then sngQuantityvalue = CSng(strQWLineValue) * sngMultiplierGroup * sngMultiplierUoP
@@ -320,7 +320,7 @@ Public Class frmStockAdj
                 Throw New ApplicationException("No" & IIf((blnZeroQuantity Or blnZeroCost), " non-zero", String.Empty) & " Product/Service Lines found.")
             End If
 
-        Catch Ex As Exception
+        Catch ex As Exception
             Dim strError As String = "Loading the QuoteWerks Document Line Item information failed:" & vbCrLf & vbCrLf & ex.Message()
             UserMessaging.FatalErrorMessage(strError)
         End Try
