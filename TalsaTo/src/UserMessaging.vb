@@ -43,11 +43,7 @@ Module UserMessaging
     ''' <remarks>Displayed with a Question style and with the application name as the title.</remarks>
     Function YesNoMessage(ByRef msg As String) As MsgBoxResult
 
-        Dim ans As MsgBoxResult
-
-        ans = MsgBox(msg, MsgBoxStyle.Question + MsgBoxStyle.YesNo, My.Application.Info.ProductName)
-
-        Return ans
+        Return MsgBox(msg, MsgBoxStyle.Question + MsgBoxStyle.YesNo, My.Application.Info.ProductName)
 
     End Function
 
@@ -58,11 +54,7 @@ Module UserMessaging
     ''' </summary>
     Function YesNoMessage(ByRef msg As String, ByRef defaultButton As MsgBoxStyle) As MsgBoxResult
 
-        Dim ans As MsgBoxResult
-
-        ans = MsgBox(msg, MsgBoxStyle.Question + MsgBoxStyle.YesNo + defaultButton, My.Application.Info.ProductName)
-
-        Return ans
+        Return MsgBox(msg, MsgBoxStyle.Question + MsgBoxStyle.YesNo + defaultButton, My.Application.Info.ProductName)
 
     End Function
 

@@ -101,7 +101,7 @@ Module modMain
         Dim confMain As Settings
         Dim confDoc As Settings
         Dim blnUseAlternatePriceFields As Boolean
-        Dim sSageSalesDocRef, sSagePurchaseDocRef As String
+        Dim sRequestedDeliveryDate, sPromisedDeliveryDate As String
         Dim bSageLoggedOn As Boolean
 
         'Sales Document transfer options
@@ -126,8 +126,8 @@ Module modMain
             confDoc = Nothing
             bSageLoggedOn = False
             sTmp = ""
-            sSagePurchaseDocRef = ""
-            sSageSalesDocRef = ""
+            sPromisedDeliveryDate = ""
+            sRequestedDeliveryDate = ""
             blnUseAlternatePriceFields = False
 
             'Set the pointer to the active QuoteWerks Application
@@ -255,14 +255,14 @@ Module modMain
                     ' work, while any other text throws and aborts the run. DocDate is reset
                     ' before the document is loaded, so the loaded copy carries today's date.
                     If confMain.GetOption("UpdateQWDocDate") Then QWapp.SetActiveDocValue("DocDate", Now.Date.ToShortDateString)
-                    sSagePurchaseDocRef = QWapp.ParseMacroString(confMain.GetOption("PromisedDeliveryMacro"))
-                    ' Despite their names, these two hold the parsed delivery date macros.
-                    ' LoadDocument receives sSageSalesDocRef as the requested date and
-                    ' sSagePurchaseDocRef as the promised date.
-                    sSageSalesDocRef = QWapp.ParseMacroString(confMain.GetOption("RequestedDeliveryMacro"))
+                    sPromisedDeliveryDate = QWapp.ParseMacroString(confMain.GetOption("PromisedDeliveryMacro"))
+                    ' These two hold the parsed delivery date macros.
+                    ' LoadDocument receives sRequestedDeliveryDate as the requested date and
+                    ' sPromisedDeliveryDate as the promised date.
+                    sRequestedDeliveryDate = QWapp.ParseMacroString(confMain.GetOption("RequestedDeliveryMacro"))
 
                     'Get document information from QuoteWerks
-                    blnStartUpOK = LoadDocument(QWapp, DocInt, confMain, confDoc, blnUseAlternatePriceFields, sSageSalesDocRef, sSagePurchaseDocRef)
+                    blnStartUpOK = LoadDocument(QWapp, DocInt, confMain, confDoc, blnUseAlternatePriceFields, sRequestedDeliveryDate, sPromisedDeliveryDate)
                 End If
             End If
 
@@ -543,7 +543,7 @@ Module modMain
                                             confMain.GetOption("SageSOTaxFromSageCustomer"),
                                             bSuppressExchangeRateError,
                                             blnUseAlternatePriceFields,
-                                            sSagePurchaseDocRef, sSageSalesDocRef,
+                                            sPromisedDeliveryDate, sRequestedDeliveryDate,
                                             confMain.GetOption("IgnoreCustomerOnHoldError"),
                                             bDocumentSalesOnHold,
                                             confMain.GetOption("OverrideNoFreeStock"), confMain.GetOption("DoNotAllocateStock"),
@@ -580,7 +580,7 @@ Module modMain
                                             confMain.GetOption("SageSOTaxFromSageCustomer"),
                                             bSuppressExchangeRateError,
                                             blnUseAlternatePriceFields,
-                                            sSagePurchaseDocRef, sSageSalesDocRef,
+                                            sPromisedDeliveryDate, sRequestedDeliveryDate,
                                             confMain.GetOption("IgnoreCustomerOnHoldError"),
                                             bDocumentSalesOnHold,
                                             confMain.GetOption("OverrideNoFreeStock"), confMain.GetOption("DoNotAllocateStock"),
@@ -604,7 +604,7 @@ Module modMain
                                                       confMain.GetOption("SageSOTaxFromSageCustomer"),
                                                       bSuppressExchangeRateError,
                                                       blnUseAlternatePriceFields,
-                                                      sSagePurchaseDocRef, sSageSalesDocRef,
+                                                      sPromisedDeliveryDate, sRequestedDeliveryDate,
                                                       confMain.GetOption("OverrideNoFreeStock"), confMain.GetOption("DoNotAllocateStock"),
                                                       bUseSOAddressSelection,
                                                       bOverideTaxes,
@@ -631,7 +631,7 @@ Module modMain
                                             confMain.GetOption("SageSOTaxFromSageCustomer"),
                                             bSuppressExchangeRateError,
                                             blnUseAlternatePriceFields,
-                                            sSagePurchaseDocRef, sSageSalesDocRef,
+                                            sPromisedDeliveryDate, sRequestedDeliveryDate,
                                             confMain.GetOption("IgnoreCustomerOnHoldError"),
                                             bDocumentSalesOnHold,
                                             confMain.GetOption("OverrideNoFreeStock"), confMain.GetOption("DoNotAllocateStock"),
@@ -652,7 +652,7 @@ Module modMain
                                             confMain.GetOption("SageSOTaxFromSageCustomer"),
                                             bSuppressExchangeRateError,
                                             blnUseAlternatePriceFields,
-                                            sSagePurchaseDocRef, sSageSalesDocRef,
+                                            sPromisedDeliveryDate, sRequestedDeliveryDate,
                                             confMain.GetOption("OverrideNoFreeStock"), confMain.GetOption("DoNotAllocateStock"),
                                             bUseSOAddressSelection,
                                             bOverideTaxes,
@@ -1590,7 +1590,7 @@ Module modMain
         Dim customerType, salesDeliveryType, productCodeSales, productDescriptionSales, productCodePurchase, productDescriptionPurchase, productVendorField As String
         Dim cGeneralFunctions As hit.Shared.General.Functions
         Dim astrChargeFilteringList() As String
-        Dim strDeliveryAddressField, strDeliveryMethod As String
+        Dim strDeliveryAddressField, strUDFValue As String
 
         Try
             'From the document we can now get the type of QW DOCTYPE used
@@ -1620,7 +1620,7 @@ Module modMain
                     doc.CarriageTaxSales = 0.0F
                     doc.CarriageTaxCodeSales = "T0"
                 Else
-                    doc.CarriageTaxSales = doc.CarriageSales * (CSng(doc.DocTaxRate) / 100.0F)
+                    doc.CarriageTaxSales = doc.CarriageSales * (doc.DocTaxRate / 100.0F)
                     doc.CarriageTaxIDSales = doc.DocTaxID
                     doc.CarriageTaxCodeSales = doc.DocTaxCode
                 End If
@@ -1673,15 +1673,15 @@ Module modMain
 
                 'Transfer the Order Priority from the UDF
                 If String.Compare(confMain.GetOption("SagePriorityFromQuoteWerks"), "True", True) = 0 Then
-                    strDeliveryMethod = QWApp.GetActiveDocValue(confMain.GetOption("SagePriorityFromQuoteWerksField"))
+                    strUDFValue = QWApp.GetActiveDocValue(confMain.GetOption("SagePriorityFromQuoteWerksField"))
                     ' IIf returns Object, hence ToString.
-                    doc.ContactSoldAddress.OrderPriority = IIf(String.IsNullOrEmpty(strDeliveryMethod), String.Empty, strDeliveryMethod).ToString()
+                    doc.ContactSoldAddress.OrderPriority = IIf(String.IsNullOrEmpty(strUDFValue), String.Empty, strUDFValue).ToString()
                 End If
 
                 'Transfer the Stock Location from the UDF
                 If String.Compare(confMain.GetOption("DefaultSupplyFromQuoteWerks"), "True", True) = 0 Then
-                    strDeliveryMethod = QWApp.GetActiveDocValue(confMain.GetOption("DefaultSupplyFromQuoteWerksField"))
-                    doc.SupplyFromWarehouse = IIf(String.IsNullOrEmpty(strDeliveryMethod), String.Empty, strDeliveryMethod).ToString()
+                    strUDFValue = QWApp.GetActiveDocValue(confMain.GetOption("DefaultSupplyFromQuoteWerksField"))
+                    doc.SupplyFromWarehouse = IIf(String.IsNullOrEmpty(strUDFValue), String.Empty, strUDFValue).ToString()
                 End If
 
                 'Document Sales Analysis1-6
@@ -1753,7 +1753,7 @@ Module modMain
                         Else
 
                             'Does the document contain shipping dates
-                            sValue = CStr(confMain.GetOption("LineItemRequestedDate"))
+                            sValue = confMain.GetOption("LineItemRequestedDate")
                             If Not String.IsNullOrEmpty(sValue) Then
                                 sValue2 = QWApp.ParseMacroString(sValue)
                                 sValue2 = QWApp.ParseMacroStringItem(sValue2, intCount)
@@ -1763,7 +1763,7 @@ Module modMain
                                     ' Settings other than "Display Warning" and "Fail Transfer"
                                     ' leave an invalid date unset and carry on. Both throws end at
                                     ' the ApplicationException Catch below.
-                                    Select Case CStr(confMain.GetOption("LineItemRequestedDateBlank"))
+                                    Select Case confMain.GetOption("LineItemRequestedDateBlank")
                                         Case "Display Warning"
                                             If um.YesNoMessage("The Item '" & doc.LineItems(intCount).CodeSales & "' on line " & (intCount + 1).ToString & " of the Document has a blank or otherwise invalid value entered in the Requested Delivery Date field (" & sValue & ") in QuoteWerks." & vbCrLf & vbCrLf &
                                                                "Do you want to continue?", MsgBoxStyle.DefaultButton2) = MsgBoxResult.No Then
@@ -1783,14 +1783,14 @@ Module modMain
                             If IsDate(sDocPromisedDate) Then doc.LineItems(intCount).PromisedDate = CDate(sDocPromisedDate)
                         Else
 
-                            sValue = CStr(confMain.GetOption("LineItemPromisedDate"))
+                            sValue = confMain.GetOption("LineItemPromisedDate")
                             If Not String.IsNullOrEmpty(sValue) Then
                                 sValue2 = QWApp.ParseMacroString(sValue)
                                 sValue2 = QWApp.ParseMacroStringItem(sValue2, intCount)
                                 If IsDate(sValue2) Then
                                     doc.LineItems(intCount).PromisedDate = CDate(sValue2)
                                 Else
-                                    Select Case CStr(confMain.GetOption("LineItemPromisedDateBlank"))
+                                    Select Case confMain.GetOption("LineItemPromisedDateBlank")
                                         Case "Display Warning"
                                             If um.YesNoMessage("The Item '" & doc.LineItems(intCount).CodeSales & "' on line " & (intCount + 1).ToString & " of the Document has a blank or otherwise invalid value entered in the Promised Delivery Date field (" & sValue & ") in QuoteWerks." & vbCrLf & vbCrLf &
                                                                "Do you want to continue?", MsgBoxStyle.DefaultButton2) = MsgBoxResult.No Then
@@ -1804,7 +1804,7 @@ Module modMain
                         End If
 
                         'Stock Location
-                        sValue = CStr(confMain.GetOption("LineItemWarehouse"))
+                        sValue = confMain.GetOption("LineItemWarehouse")
                         ' An empty LineItemWarehouse leaves each line's warehouse as loaded.
                         If Not String.IsNullOrEmpty(sValue) Then
                             sValue2 = QWApp.ParseMacroString(sValue)
