@@ -263,7 +263,7 @@ Partial Public Class frmEventWaiter
         Next
     End Function
 
-    Private Function ValidateQuoteWerksDocType(ByRef intEvent As Integer) As Boolean
+    Private Function ValidateQuoteWerksDocType(ByRef intCurrentRuleLocation As Integer) As Boolean
         'Hopefully does the quickest check on active Document Type & status to see if
         'we may need to continue.
         'returns True if ok to validate further
@@ -281,12 +281,12 @@ Partial Public Class frmEventWaiter
         ' DocumentType and DocumentStatus are parallel "|" lists, and each status group uses ","
         ' between statuses. For DocumentType "Quote|Order" with DocumentStatus "Open,Pending|All",
         ' a Quote passes when its status is Open or Pending, and an Order passes at any status.
-        ' There must be at least as many status groups as types. Here intEvent is an index into
-        ' pobjRules.
-        strDocType = Split(pobjRules(intEvent).DocumentType, "|")
-        strStatuses = Split(pobjRules(intEvent).DocumentStatus, "|")
+        ' There must be at least as many status groups as types. Here intCurrentRuleLocation is an
+        ' index into pobjRules.
+        strDocType = Split(pobjRules(intCurrentRuleLocation).DocumentType, "|")
+        strStatuses = Split(pobjRules(intCurrentRuleLocation).DocumentStatus, "|")
 
-        Dim intDocStatuses() As String
+        Dim strDocStatuses() As String
         Dim DocProcess As Boolean = False
 
         ' If there is an active document in QuoteWerks
@@ -300,15 +300,15 @@ Partial Public Class frmEventWaiter
                 If (String.Compare(strDocType(intCurrentCounter), strCurrentDocType, True) = 0 Or _
                 String.Compare(strDocType(intCurrentCounter), "All", True) = 0) Then
                     ' Doc type is identified so now check whether statuses are valid
-                    intDocStatuses = Split(strStatuses(intCurrentCounter), ",")
+                    strDocStatuses = Split(strStatuses(intCurrentCounter), ",")
 
                     'search for the current docstatus in list of docstatuses
-                    For intCurrentCounterStat = intDocStatuses.GetLowerBound(0) To intDocStatuses.GetUpperBound(0)
+                    For intCurrentCounterStat = strDocStatuses.GetLowerBound(0) To strDocStatuses.GetUpperBound(0)
                         ' A status group matches any status only when the whole group is "All".
                         ' "All" inside a longer list such as "Open,All" is compared like any other
                         ' status name. Exit For leaves only the status loop. Once DocProcess is
                         ' True, no later type can reset it.
-                        If String.Compare(intDocStatuses(intCurrentCounterStat), strCurrentDocTypeStatus, True) = 0 Or _
+                        If String.Compare(strDocStatuses(intCurrentCounterStat), strCurrentDocTypeStatus, True) = 0 Or _
                             String.Compare(strStatuses(intCurrentCounter), "All", True) = 0 Then
                             DocProcess = True
                             Exit For
@@ -327,15 +327,15 @@ Partial Public Class frmEventWaiter
             ' Test for an additional document field to test for.
             ' If this field is not empty then run its macro against the value of that
             ' document field.
-            If Not String.IsNullOrEmpty(pobjRules(intEvent).AndDocumentField) Then
+            If Not String.IsNullOrEmpty(pobjRules(intCurrentRuleLocation).AndDocumentField) Then
                 ' Test to see whether QuoteWerks field is equal to the value in the document level field
-                Dim acc() As String = pobjRules(intEvent).AndDocumentField.Split("|")
+                Dim strAndField() As String = pobjRules(intCurrentRuleLocation).AndDocumentField.Split("|")
 
-                Dim macro As String = pobjValidator.loadMacroName(acc(1))
+                Dim macro As String = pobjValidator.loadMacroName(strAndField(1))
 
                 Dim params() As Object = New Object(4) {}
-                params(0) = pobjHITQW.GetActiveDocValue(acc(0))
-                params(1) = acc(2)
+                params(0) = pobjHITQW.GetActiveDocValue(strAndField(0))
+                params(1) = strAndField(2)
                 params(2) = "Text"
                 params(3) = ""
                 params(4) = False
@@ -444,7 +444,7 @@ Partial Public Class frmEventWaiter
 
     Private Function ValidateDocumentMultiLine(ByVal intCurrentRuleLocation As Integer) As Boolean
         Dim intItemLine As Integer
-        Dim intDocType As Integer
+        Dim intLineType As Integer
         Dim intCounter As Integer
         Dim blnReturn As Boolean
         Dim strArgument As String = ""
@@ -468,7 +468,7 @@ Partial Public Class frmEventWaiter
         params = New Object(4) {}
         blnReturn = True
 
-        intDocType = 0
+        intLineType = 0
 
         ' Get an argument value
         strArgument = pobjRules(intCurrentRuleLocation).Argument
@@ -485,7 +485,7 @@ Partial Public Class frmEventWaiter
             'initial filter
             blnReturn = False
             'second filter - product line type
-            intDocType = pobjHITQW.GetActiveLineItemValue(intCounter, "LineType")
+            intLineType = pobjHITQW.GetActiveLineItemValue(intCounter, "LineType")
 
             'third filter - based on requested item line
             Try
@@ -497,7 +497,7 @@ Partial Public Class frmEventWaiter
             End Try
 
             'all filters are carried out by this routine and returns true if filtering is successful
-            blnReturn = ValidateLineType(intDocType, intItemLine, intCounter)
+            blnReturn = ValidateLineType(intLineType, intItemLine, intCounter)
 
             'if all filters are passed continue to carry out the validation checks
             If blnReturn Then
@@ -552,7 +552,7 @@ Partial Public Class frmEventWaiter
                     'initial filter
                     blnReturn = False
                     'second filter - product line type
-                    intDocType = pobjHITQW.GetActiveLineItemValue(intCounter, "LineType")
+                    intLineType = pobjHITQW.GetActiveLineItemValue(intCounter, "LineType")
 
                     'third filter - based on requested item line
                     Try
@@ -562,7 +562,7 @@ Partial Public Class frmEventWaiter
                     End Try
 
                     'all filters are carried out by this routine and returns true if filtering is successful
-                    blnReturn = ValidateLineType(intDocType, intItemLine, intCounter)
+                    blnReturn = ValidateLineType(intLineType, intItemLine, intCounter)
 
                     'if all filters are passed continue to carry out the validation checks
                     If blnReturn Then
@@ -604,7 +604,7 @@ Partial Public Class frmEventWaiter
     Private Function ValidateDocumentItem(ByVal intCurrentRuleLocation As Integer) As Boolean
 
         Dim intItemLine As Integer
-        Dim intDocType As Integer
+        Dim intLineType As Integer
         Dim intCounter As Integer
         Dim blnReturn As Boolean
         Dim strArgument As String = ""
@@ -627,14 +627,14 @@ Partial Public Class frmEventWaiter
         params = New Object(4) {}
         blnReturn = True
 
-        intDocType = 0
+        intLineType = 0
 
         'filtering for loops
         For intCounter = 0 To pobjHITQW.ItemRowCount - 1
             'initial filter
             blnReturn = False
             'second filter - product line type
-            intDocType = pobjHITQW.GetActiveLineItemValue(intCounter, "LineType")
+            intLineType = pobjHITQW.GetActiveLineItemValue(intCounter, "LineType")
 
             'third filter - based on requested item line
             Try
@@ -644,7 +644,7 @@ Partial Public Class frmEventWaiter
             End Try
 
             'all filters are carried out by this routine and returns true if filtering is successful
-            blnReturn = ValidateLineType(intDocType, intItemLine, intCounter)
+            blnReturn = ValidateLineType(intLineType, intItemLine, intCounter)
 
             'if all filters are passed continue to carry out the validation checks
             If blnReturn Then
@@ -739,115 +739,115 @@ Partial Public Class frmEventWaiter
             Case 0
                 ValidateLineType = True
                 ' 1 - Product or Service (1)
-            Case 1
-                If (intQWLineType = 1) Then
+            Case qwLineType.ProductService
+                If (intQWLineType = qwLineType.ProductService) Then
                     ValidateLineType = True
                 End If
                 ' 2 - Comment Line (2)
-            Case 2
-                If (intQWLineType = 2) Then
+            Case qwLineType.Comment
+                If (intQWLineType = qwLineType.Comment) Then
                     ValidateLineType = True
                 End If
                 ' 4 - Subtotal Line (4)
-            Case 4
-                If (intQWLineType = 4) Then
+            Case qwLineType.SubTotal
+                If (intQWLineType = qwLineType.SubTotal) Then
                     ValidateLineType = True
                 End If
                 ' 8 - Group Header (8)
-            Case 8
-                If (intQWLineType = 8) Then
+            Case qwLineType.GroupHeader
+                If (intQWLineType = qwLineType.GroupHeader) Then
                     ValidateLineType = True
                 End If
                 ' 16 - Running Subtotal (16)
-            Case 16
-                If (intQWLineType = 16) Then
+            Case qwLineType.RunningSubTotal
+                If (intQWLineType = qwLineType.RunningSubTotal) Then
                     ValidateLineType = True
                 End If
                 ' 64 - % Discount Line (64)
-            Case 64
-                If (intQWLineType = 64) Then
+            Case qwLineType.PercentDiscount
+                If (intQWLineType = qwLineType.PercentDiscount) Then
                     ValidateLineType = True
                 End If
                 ' 128 - % Charge Line (128)
-            Case 128
-                If (intQWLineType = 128) Then
+            Case qwLineType.PercentCharge
+                If (intQWLineType = qwLineType.PercentCharge) Then
                     ValidateLineType = True
                 End If
-                ' 201 - All items that are not deleted
-            Case 201
-                ' If the item is not deleted (4) then return true
-                If ((pobjHITQW.GetActiveLineItemValue(intRow, "LineAttributes") And 4) = 0) Then
+                ' 201 - All items that are printed
+            Case lineTypeEnum.cLinePrinting
+                ' If the item is not marked Don't Print (4) then return true
+                If ((pobjHITQW.GetActiveLineItemValue(intRow, "LineAttributes") And qwLineAttribute.DontPrint) = 0) Then
                     ValidateLineType = True
                 End If
                 ' 502 - First line only (row 0)
-            Case 502
+            Case lineTypeEnum.cFirstLine
                 If intRow = 0 Then
                     ValidateLineType = True
                 End If
                 ' 1001 - Product Or Service Line (1)
-            Case 1001
-                If (intQWLineType = 1) Then
+            Case lineTypeEnum.cFirstProductServiceLine
+                If (intQWLineType = qwLineType.ProductService) Then
                     If pintNumProductService = 0 Then
                         ValidateLineType = True
                         pintNumProductService += 1
                     End If
                 End If
                 ' 1002 - Comment Line (2)
-            Case 1002
-                If (intQWLineType = 2) Then
+            Case lineTypeEnum.cFirstCommentLine
+                If (intQWLineType = qwLineType.Comment) Then
                     If pintNumComment = 0 Then
                         ValidateLineType = True
                         pintNumComment += 1
                     End If
                 End If
                 ' 1004 - Subtotal Line (4)
-            Case 1004
-                If (intQWLineType = 4) Then
+            Case lineTypeEnum.cFirstSubTotalLine
+                If (intQWLineType = qwLineType.SubTotal) Then
                     If pintNumSubTotal = 0 Then
                         ValidateLineType = True
                         pintNumSubTotal += 1
                     End If
                 End If
                 ' 1008 - Group Header (8)
-            Case 1008
-                If (intQWLineType = 8) Then
+            Case lineTypeEnum.cFirstGroupHeader
+                If (intQWLineType = qwLineType.GroupHeader) Then
                     If pintNumGroupHeader = 0 Then
                         ValidateLineType = True
                         pintNumGroupHeader += 1
                     End If
                 End If
                 ' 1016 - Running Subtotal (16)
-            Case 1016
-                If (intQWLineType = 16) Then
+            Case lineTypeEnum.cFirstRunningSubTotalLine
+                If (intQWLineType = qwLineType.RunningSubTotal) Then
                     If (pintNumRunningSubTotal = 0) Then
                         ValidateLineType = True
                         pintNumRunningSubTotal += 1
                     End If
                 End If
                 ' 1064 - % Discount Line
-            Case 1064
-                If (intQWLineType = 64) Then
+            Case lineTypeEnum.cFirstPercentDiscount
+                If (intQWLineType = qwLineType.PercentDiscount) Then
                     If pintNumPercentDiscount = 0 Then
                         ValidateLineType = True
                         pintNumPercentDiscount += 1
                     End If
                 End If
                 ' 1128 - % Charge Line
-            Case 1128
-                If (intQWLineType = 128) Then
+            Case lineTypeEnum.cFirstPercentCharge
+                If (intQWLineType = qwLineType.PercentCharge) Then
                     If (pintNumPercentCharge = 0) Then
                         ValidateLineType = True
                         pintNumPercentCharge += 1
                     End If
                 End If
                 ' 301 - Not Doc Header (0)
-            Case 301
+            Case lineTypeEnum.cAllLinesNotFirst
                 If intRow <> 0 Then
                     ValidateLineType = True
                 End If
                 ' Occurance of type 1 - Product or Service (1)
-            Case 2001
-                If (intQWLineType = 1) Then
+            Case lineTypeEnum.cProductServiceLinesNotFirst
+                If (intQWLineType = qwLineType.ProductService) Then
                     If pintNumProductService = 0 Then
                         pintNumProductService += 1
                     Else
@@ -856,8 +856,8 @@ Partial Public Class frmEventWaiter
                     End If
                 End If
                 ' Occurance of type 2 - Comment Line (2)
-            Case 2002
-                If (intQWLineType = 2) Then
+            Case lineTypeEnum.cCommentLinesNotFirst
+                If (intQWLineType = qwLineType.Comment) Then
                     If pintNumComment = 0 Then
                         pintNumComment += 1
                     Else
@@ -866,8 +866,8 @@ Partial Public Class frmEventWaiter
                     End If
                 End If
                 ' Occurance of type 4 - Subtotal Line (4)
-            Case 2004
-                If (intQWLineType = 4) Then
+            Case lineTypeEnum.cSubTotalLinesNotFirst
+                If (intQWLineType = qwLineType.SubTotal) Then
                     If pintNumSubTotal = 0 Then
                         pintNumSubTotal += 1
                     Else
@@ -876,8 +876,8 @@ Partial Public Class frmEventWaiter
                     End If
                 End If
                 ' 2016 - Occurance of type 16 - Running Subtotal (16)
-            Case 2016
-                If (intQWLineType = 16) Then
+            Case lineTypeEnum.cRunningSubTotalLinesNotFirst
+                If (intQWLineType = qwLineType.RunningSubTotal) Then
                     If pintNumRunningSubTotal = 0 Then
                         pintNumRunningSubTotal += 1
                     Else
@@ -886,8 +886,8 @@ Partial Public Class frmEventWaiter
                     End If
                 End If
                 ' 2064 - Occurance of type 64 - % Discount Line (64)
-            Case 2064
-                If (intQWLineType = 64) Then
+            Case lineTypeEnum.cPercentDiscountLinesNotFirst
+                If (intQWLineType = qwLineType.PercentDiscount) Then
                     If pintNumPercentDiscount = 0 Then
                         pintNumPercentDiscount += 1
                     Else
@@ -896,8 +896,8 @@ Partial Public Class frmEventWaiter
                     End If
                 End If
                 ' 2128 - Occurance of type 128 - % Charge Line (128)
-            Case 2128
-                If (intQWLineType = 128) Then
+            Case lineTypeEnum.cPercentChargeNotFirst
+                If (intQWLineType = qwLineType.PercentCharge) Then
                     If pintNumPercentCharge = 0 Then
                         pintNumPercentCharge += 1
                     Else
@@ -905,10 +905,10 @@ Partial Public Class frmEventWaiter
                         pintNumPercentCharge += 1
                     End If
                 End If
-                ' 401 - Items that are not deleted, apart from the first one
-            Case 401
-                ' If the item is not deleted (4) and not the first such item return true
-                If (pobjHITQW.GetActiveLineItemValue(intRow, "LineAttributes") And 4) = 0 Then
+                ' 401 - Items that are printed, apart from the first one
+            Case lineTypeEnum.cLinesForPrintingNotFirst
+                ' If the item is not marked Don't Print (4) and not the first such item return true
+                If (pobjHITQW.GetActiveLineItemValue(intRow, "LineAttributes") And qwLineAttribute.DontPrint) = 0 Then
                     If (Me.pintNumPrintLines = 0) Then
                         Me.pintNumPrintLines += 1
                     Else
@@ -1059,7 +1059,7 @@ Partial Public Class frmEventWaiter
         RunValidation(6)
     End Sub
 
-    Private Sub QWApp_AfterShippingSelection(ByVal ByValiResult As Short)
+    Private Sub QWApp_AfterShippingSelection(ByVal iResult As Short)
         RunValidation(7)
     End Sub
 

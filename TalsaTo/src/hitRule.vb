@@ -186,58 +186,58 @@ Public Class hitRule
                 ' The indexer returns the first child element with that name, or Nothing. All
                 ' seventeen children must be present, because reading InnerText on Nothing throws
                 ' and aborts the whole load.
-                Dim nameElement As XmlElement = (CType(nodes(i)("Name"), XmlElement))
+                Dim nameElement As XmlElement = nodes(i)("Name")
                 ' InnerText joins all descendant text, so an empty element yields "" rather than
                 ' Nothing.
-                Dim strNameValue As String = CType(nameElement.InnerText, String)
+                Dim strNameValue As String = nameElement.InnerText
 
-                Dim documentTypeElement As XmlElement = (CType(nodes(i)("DocumentType"), XmlElement))
-                Dim strDocumentTypeValue As String = CType(documentTypeElement.InnerText, String)
+                Dim documentTypeElement As XmlElement = nodes(i)("DocumentType")
+                Dim strDocumentTypeValue As String = documentTypeElement.InnerText
 
-                Dim documentStatusElement As XmlElement = (CType(nodes(i)("DocumentStatus"), XmlElement))
-                Dim strDocumentStatusValue As String = CType(documentStatusElement.InnerText, String)
+                Dim documentStatusElement As XmlElement = nodes(i)("DocumentStatus")
+                Dim strDocumentStatusValue As String = documentStatusElement.InnerText
 
-                Dim andDocFieldElement As XmlElement = (CType(nodes(i)("AndDocumentField"), XmlElement))
-                Dim strAndDocFieldValue As String = CType(andDocFieldElement.InnerText, String)
+                Dim andDocFieldElement As XmlElement = nodes(i)("AndDocumentField")
+                Dim strAndDocFieldValue As String = andDocFieldElement.InnerText
 
-                Dim validationLevelElement As XmlElement = (CType(nodes(i)("ValidationLevel"), XmlElement))
-                Dim strValidationLevelValue As String = CType(validationLevelElement.InnerText, String)
+                Dim validationLevelElement As XmlElement = nodes(i)("ValidationLevel")
+                Dim strValidationLevelValue As String = validationLevelElement.InnerText
 
-                Dim fieldElement As XmlElement = (CType(nodes(i)("Field"), XmlElement))
-                Dim strFieldValue As String = CType(fieldElement.InnerText, String)
+                Dim fieldElement As XmlElement = nodes(i)("Field")
+                Dim strFieldValue As String = fieldElement.InnerText
 
-                Dim fieldTypeElement As XmlElement = (CType(nodes(i)("FieldType"), XmlElement))
-                Dim strFieldTypeValue As String = CType(fieldTypeElement.InnerText, String)
+                Dim fieldTypeElement As XmlElement = nodes(i)("FieldType")
+                Dim strFieldTypeValue As String = fieldTypeElement.InnerText
 
-                Dim macroElement As XmlElement = (CType(nodes(i)("Macro"), XmlElement))
-                Dim strMacroValue As String = CType(macroElement.InnerText, String)
+                Dim macroElement As XmlElement = nodes(i)("Macro")
+                Dim strMacroValue As String = macroElement.InnerText
 
-                Dim argumentElement As XmlElement = (CType(nodes(i)("Argument"), XmlElement))
-                Dim strArgumentValue As String = CType(argumentElement.InnerText, String)
+                Dim argumentElement As XmlElement = nodes(i)("Argument")
+                Dim strArgumentValue As String = argumentElement.InnerText
 
-                Dim argumentMacroElement As XmlElement = (CType(nodes(i)("ArgumentMacro"), XmlElement))
-                Dim strArgumentMacroValue As String = CType(argumentMacroElement.InnerText, String)
+                Dim argumentMacroElement As XmlElement = nodes(i)("ArgumentMacro")
+                Dim strArgumentMacroValue As String = argumentMacroElement.InnerText
 
-                Dim itemLineElement As XmlElement = (CType(nodes(i)("ItemLine"), XmlElement))
-                Dim strItemLineValue As String = CType(itemLineElement.InnerText, String)
+                Dim itemLineElement As XmlElement = nodes(i)("ItemLine")
+                Dim strItemLineValue As String = itemLineElement.InnerText
 
-                Dim eventElement As XmlElement = (CType(nodes(i)("Event"), XmlElement))
-                Dim strEventValue As String = CType(eventElement.InnerText, String)
+                Dim eventElement As XmlElement = nodes(i)("Event")
+                Dim strEventValue As String = eventElement.InnerText
 
-                Dim userFieldNameElement As XmlElement = (CType(nodes(i)("UserFieldName"), XmlElement))
-                Dim strUserFieldNameValue As String = CType(userFieldNameElement.InnerText, String)
+                Dim userFieldNameElement As XmlElement = nodes(i)("UserFieldName")
+                Dim strUserFieldNameValue As String = userFieldNameElement.InnerText
 
-                Dim errorLevelElement As XmlElement = (CType(nodes(i)("ErrorLevel"), XmlElement))
-                Dim strErrorLevelValue As String = CType(errorLevelElement.InnerText, String)
+                Dim errorLevelElement As XmlElement = nodes(i)("ErrorLevel")
+                Dim strErrorLevelValue As String = errorLevelElement.InnerText
 
-                Dim caseSensitiveElement As XmlElement = (CType(nodes(i)("CaseSensitive"), XmlElement))
-                Dim strCaseSensitiveValue As String = CType(caseSensitiveElement.InnerText, String)
+                Dim caseSensitiveElement As XmlElement = nodes(i)("CaseSensitive")
+                Dim strCaseSensitiveValue As String = caseSensitiveElement.InnerText
 
-                Dim appendElement As XmlElement = (CType(nodes(i)("Append"), XmlElement))
-                Dim strAppendValue As String = CType(appendElement.InnerText, String)
+                Dim appendElement As XmlElement = nodes(i)("Append")
+                Dim strAppendValue As String = appendElement.InnerText
 
-                Dim customMessageElement As XmlElement = (CType(nodes(i)("CustomMessage"), XmlElement))
-                Dim strCustomMessageValue As String = CType(customMessageElement.InnerText, String)
+                Dim customMessageElement As XmlElement = nodes(i)("CustomMessage")
+                Dim strCustomMessageValue As String = customMessageElement.InnerText
 
 
                 Dim curRule As hitRule = New hitRule(strNameValue, _
@@ -257,24 +257,6 @@ Public Class hitRule
                                                      strCaseSensitiveValue, _
                                                      strAppendValue, _
                                                      strCustomMessageValue)
-
-                customMessageElement.InnerText = strCustomMessageValue
-                appendElement.InnerText = strAppendValue
-                caseSensitiveElement.InnerText = strCaseSensitiveValue
-                errorLevelElement.InnerText = strErrorLevelValue
-                userFieldNameElement.InnerText = strUserFieldNameValue
-                eventElement.InnerText = strEventValue
-                itemLineElement.InnerText = strItemLineValue
-                argumentMacroElement.InnerText = strArgumentMacroValue
-                argumentElement.InnerText = strArgumentValue
-                macroElement.InnerText = strMacroValue
-                fieldTypeElement.InnerText = strFieldTypeValue
-                fieldElement.InnerText = strFieldValue
-                validationLevelElement.InnerText = strValidationLevelValue
-                andDocFieldElement.InnerText = strAndDocFieldValue
-                documentStatusElement.InnerText = strDocumentStatusValue
-                documentTypeElement.InnerText = strDocumentTypeValue
-                nameElement.InnerText = strNameValue
 
 
                 rules(i) = curRule
