@@ -69,7 +69,7 @@ Partial Public Class hitSageFunction
             ' but, sometimes not, because the first line items could have been set to, and excluded
             iFirstSupplier = -1
             ' Option Compare Text makes this vendor match case-insensitive. The same applies to
-            ' the vendor checks at 225 and 393.
+            ' the vendor checks in the line loop below.
             For i = 0 To doc.NumLineItems - 1
                 If doc.LineItems(i).LineType = hitLineType.ProductService Then
                     If doc.LineItems(i).VendorName = sVendor Then
@@ -489,8 +489,8 @@ Partial Public Class hitSageFunction
                     objDocument.Header("CARR_TAX").Value = CDbl(IIf(bMCAccount, doc.CarriageTaxPurchaseTotalFromCarrSum * doc.LineItems(iFirstSupplier).Vendor.ExchangeRate, doc.CarriageTaxPurchaseTotalFromCarrSum))
                 Else
                     objDocument.Header("CARR_NET").Value = CDbl(IIf(bMCAccount, lCarriageTotal * doc.LineItems(iFirstSupplier).Vendor.ExchangeRate, lCarriageTotal))
-                    ' The same rule as at 425, but using the document tax rate instead of the
-                    ' supplier's default rate.
+                    ' The same rule as in the supplier tax code branch above, but using the
+                    ' document tax rate instead of the supplier's default rate.
                     objDocument.Header("CARR_TAX").Value = IIf(bMCAccount, CDbl(IIf(doc.CarriageTaxIDPurchase = 0, 0, (Round(lCarriageTotal * (CDbl(doc.DocTaxRate) / 100), 2)))) * doc.LineItems(iFirstSupplier).Vendor.ExchangeRate, CDbl(IIf(doc.CarriageTaxIDPurchase = 0, 0, (Round(lCarriageTotal * (CDbl(doc.DocTaxRate) / 100), 2)))))
                 End If
 

@@ -54,7 +54,7 @@ Partial Public Class hitSageFunction
             If doc.SageCurrencyIndex <> 0 Then
                 objInvoicePost.Header("CURRENCY").Value = doc.SageCurrencyIndex
                 objInvoicePost.Header("CURRENCY_USED").Value = doc.SageCurrencyIndex
-                objInvoicePost.Header("FOREIGN_RATE").Value = CDbl(doc.ExchangeRate)
+                objInvoicePost.Header("FOREIGN_RATE").Value = doc.ExchangeRate
                 bMultiCurrency = True
             End If
 
@@ -117,9 +117,9 @@ Partial Public Class hitSageFunction
             ' With customer discount on, negative-priced product lines are left off below and
             ' their total posts here as one net-value discount. On versions before 18 this throws,
             ' so nothing is saved.
-            If bUseCustomerDiscount And doc.SumNegativeLines > CSng(0) Then
+            If bUseCustomerDiscount And doc.SumNegativeLines > 0 Then
                 If m_version >= 18 Then
-                    objInvoicePost.Header("NETVALUE_DISCOUNT").Value = CDbl(IIf(bMultiCurrency, doc.SumNegativeLines * doc.ExchangeRate, CDbl(doc.SumNegativeLines)))
+                    objInvoicePost.Header("NETVALUE_DISCOUNT").Value = CDbl(IIf(bMultiCurrency, doc.SumNegativeLines * doc.ExchangeRate, doc.SumNegativeLines))
                     ' The percent uses unconverted values, because currency conversion does not
                     ' change the ratio. For example, 25 off a net price of 500 gives 5.
                     objInvoicePost.Header("NETVALUE_DISCOUNT_PERCENT").Value = CDbl(doc.SumNegativeLines / doc.NetPrice * CDbl(100))
@@ -152,7 +152,7 @@ Partial Public Class hitSageFunction
                                 If IsNumeric(doc.OverrideValuesSales(i)) Then
                                     objInvoicePost.Header(doc.OverrideFieldsSales(i)).Value = CInt(doc.OverrideValuesSales(i))
                                 Else
-                                    objInvoicePost.Header(doc.OverrideFieldsSales(i)).Value = CInt(0)
+                                    objInvoicePost.Header(doc.OverrideFieldsSales(i)).Value = 0
                                 End If
 
                             Case Is = 8
@@ -192,7 +192,7 @@ Partial Public Class hitSageFunction
                         ' the line.
                         If doc.LineItems(i).Exclude And bStopExcludeLines Then bPrintThisLine = False
                         If doc.LineItems(i).DontPrint And bStopDontPrintLines Then bPrintThisLine = False
-                        If bUseCustomerDiscount And doc.LineItems(i).NetPrice < CSng(0) Then bPrintThisLine = False
+                        If bUseCustomerDiscount And doc.LineItems(i).NetPrice < 0 Then bPrintThisLine = False
                         ' Rolled-up lines are never sent on their own.
                         If doc.LineItems(i).RolledUp Then bPrintThisLine = False
                         ' In header-types-only mode, sub-items are dropped and their group header

@@ -38,7 +38,7 @@ Partial Public Class hitSageFunction
 
         Dim objSalesOrder As Object = Nothing
         Dim lineItem As Object = Nothing
-        Dim bStopItem As Boolean
+        Dim bAddItem As Boolean
         Dim iICount As Integer
         Dim bExchangeRateUsed As Boolean = False
 
@@ -165,43 +165,43 @@ Partial Public Class hitSageFunction
             ' OverrideFieldsSales and must be at least as long. A field is written only if its
             ' name is non-empty and either its value is non-empty or blanks are allowed for it.
             If doc.NumOverridesSales > 0 Then
-                For iICount = CInt(doc.OverrideFieldsSales.GetLowerBound(0)) To CInt(doc.OverrideFieldsSales.GetUpperBound(0))
+                For iICount = doc.OverrideFieldsSales.GetLowerBound(0) To doc.OverrideFieldsSales.GetUpperBound(0)
                     If Not String.IsNullOrEmpty(doc.OverrideFieldsSales(iICount)) AndAlso _
                         (Not String.IsNullOrEmpty(doc.OverrideValuesSales(iICount)) Or _
                         doc.OverrideBlanksSales(iICount)) Then
 
-                        Dim o As Object = objSalesOrder.Header(doc.OverrideFieldsSales(iICount)).Type
+                        Dim iFieldType As Object = objSalesOrder.Header(doc.OverrideFieldsSales(iICount)).Type
                         ' The value is converted by the header field's Type code: -6 is written as
                         ' 1 or 0, 4 and 5 as Integer, 8 as Double, 9 as Date and 12 as text cut to
                         ' the field's Length. Any other type code is skipped. Non-numeric text
                         ' gives 0 and an unreadable date leaves the field unchanged.
-                        If o = -6 Then
+                        If iFieldType = -6 Then
                             'boolean
                             If OverrideIsSet(doc.OverrideValuesSales(iICount)) Then
                                 objSalesOrder.Header(doc.OverrideFieldsSales(iICount)).Value() = 1
                             Else
                                 objSalesOrder.Header(doc.OverrideFieldsSales(iICount)).Value() = 0
                             End If
-                        ElseIf o = 4 OrElse o = 5 Then
+                        ElseIf iFieldType = 4 OrElse iFieldType = 5 Then
                             'integer
                             If IsNumeric(doc.OverrideValuesSales(iICount)) Then
                                 objSalesOrder.Header(doc.OverrideFieldsSales(iICount)).Value() = CInt(doc.OverrideValuesSales(iICount))
                             Else
                                 objSalesOrder.Header(doc.OverrideFieldsSales(iICount)).Value() = 0
                             End If
-                        ElseIf o = 8 Then
+                        ElseIf iFieldType = 8 Then
                             'single
                             If IsNumeric(doc.OverrideValuesSales(iICount)) Then
                                 objSalesOrder.Header(doc.OverrideFieldsSales(iICount)).Value() = CDbl(doc.OverrideValuesSales(iICount))
                             Else
                                 objSalesOrder.Header(doc.OverrideFieldsSales(iICount)).Value() = 0
                             End If
-                        ElseIf o = 9 Then
+                        ElseIf iFieldType = 9 Then
                             'date
                             If IsDate(doc.OverrideValuesSales(iICount)) Then
                                 objSalesOrder.Header(doc.OverrideFieldsSales(iICount)).Value() = CDate(doc.OverrideValuesSales(iICount))
                             End If
-                        ElseIf o = 12 Then
+                        ElseIf iFieldType = 12 Then
                             'string
                             If String.IsNullOrEmpty(doc.OverrideValuesSales(iICount)) Then
                                 objSalesOrder.Header(doc.OverrideFieldsSales(iICount)).Value() = ""
@@ -218,33 +218,33 @@ Partial Public Class hitSageFunction
                 Select Case doc.LineItems(iICount).LineType
                     Case hitLineType.ProductService, hitLineType.PercentDiscount, hitLineType.PercentCharge
                         ' True here means the line is added. Each later check can only clear it.
-                        bStopItem = True
+                        bAddItem = True
                         ' The same Exclude and DontPrint filters repeat for each line type below.
-                        If CBool(doc.LineItems(iICount).Exclude And bStopExcludeLines) Then
-                            bStopItem = False
+                        If doc.LineItems(iICount).Exclude And bStopExcludeLines Then
+                            bAddItem = False
                         End If
-                        If CBool(doc.LineItems(iICount).DontPrint And bStopDontPrintLines) Then
-                            bStopItem = False
+                        If doc.LineItems(iICount).DontPrint And bStopDontPrintLines Then
+                            bAddItem = False
                         End If
                         ' Negative-price lines are already counted in NETVALUE_DISCOUNT, so adding
                         ' them here would apply the discount twice.
-                        If CBool(bUseCustomerDiscount And doc.LineItems(iICount).NetPrice < 0) Then
+                        If bUseCustomerDiscount And doc.LineItems(iICount).NetPrice < 0 Then
                             'don't add negative lines if the customer discount is to be used
-                            bStopItem = False
+                            bAddItem = False
                         End If
                         If doc.LineItems(iICount).RolledUp Then
-                            bStopItem = False
+                            bAddItem = False
                         End If
                         If doc.LineItems(iICount).SubItem And bHeaderLineTypesOnly Then
                             'no sub items for HeaderLineTypesOnly
-                            bStopItem = False
+                            bAddItem = False
                         End If
                         If doc.LineItems(iICount).LineType = hitLineType.GroupHeader And Not bHeaderLineTypesOnly Then
                             'no groupheaders for HeaderLineTypesOnly
-                            bStopItem = False
+                            bAddItem = False
                         End If
 
-                        If bStopItem Then
+                        If bAddItem Then
                             Call CreateProductSalesOrderItem(doc.LineItems(iICount), _
                                                              objSalesOrder, _
                                                              lineItem, _
@@ -259,15 +259,15 @@ Partial Public Class hitSageFunction
                     Case hitLineType.Comment
                         'need to put comments in here too
                         If bCommentLines Then
-                            bStopItem = True
-                            If CBool(doc.LineItems(iICount).Exclude And bStopExcludeLines) Then
-                                bStopItem = False
+                            bAddItem = True
+                            If doc.LineItems(iICount).Exclude And bStopExcludeLines Then
+                                bAddItem = False
                             End If
-                            If CBool(doc.LineItems(iICount).DontPrint And bStopDontPrintLines) Then
-                                bStopItem = False
+                            If doc.LineItems(iICount).DontPrint And bStopDontPrintLines Then
+                                bAddItem = False
                             End If
 
-                            If bStopItem Then
+                            If bAddItem Then
                                 'Add in the comment lines for this product here...
                                 lineItem = objSalesOrder.Items.Add
                                 lineItem.Fields.Item("STOCK_CODE").Value = "M"
@@ -289,15 +289,15 @@ Partial Public Class hitSageFunction
                                                              bExchangeRateUsed, _
                                                              doc.ExchangeRate)
                         ElseIf bGroupHeaderLines Then
-                            bStopItem = True
-                            If CBool(doc.LineItems(iICount).Exclude And bStopExcludeLines) Then
-                                bStopItem = False
+                            bAddItem = True
+                            If doc.LineItems(iICount).Exclude And bStopExcludeLines Then
+                                bAddItem = False
                             End If
-                            If CBool(doc.LineItems(iICount).DontPrint And bStopDontPrintLines) Then
-                                bStopItem = False
+                            If doc.LineItems(iICount).DontPrint And bStopDontPrintLines Then
+                                bAddItem = False
                             End If
 
-                            If bStopItem Then
+                            If bAddItem Then
                                 'Add in the group header lines for this product here...
                                 lineItem = objSalesOrder.Items.Add
                                 lineItem.Fields.Item("STOCK_CODE").Value = "M"
@@ -308,15 +308,15 @@ Partial Public Class hitSageFunction
 
                     Case hitLineType.Header
                         If bHeaderLines Then
-                            bStopItem = True
-                            If CBool(doc.LineItems(iICount).Exclude And bStopExcludeLines) Then
-                                bStopItem = False
+                            bAddItem = True
+                            If doc.LineItems(iICount).Exclude And bStopExcludeLines Then
+                                bAddItem = False
                             End If
-                            If CBool(doc.LineItems(iICount).DontPrint And bStopDontPrintLines) Then
-                                bStopItem = False
+                            If doc.LineItems(iICount).DontPrint And bStopDontPrintLines Then
+                                bAddItem = False
                             End If
 
-                            If bStopItem Then
+                            If bAddItem Then
                                 'Add in the Header lines for this product here...
                                 lineItem = objSalesOrder.Items.Add
                                 lineItem.Fields.Item("STOCK_CODE").Value = "M"
@@ -328,12 +328,12 @@ Partial Public Class hitSageFunction
                     ' Extra-info lines are not gated by any flag and ignore DontPrint. Only
                     ' Exclude can drop them.
                     Case hitLineType.ExtraProductInfo
-                        bStopItem = True
-                        If CBool(doc.LineItems(iICount).Exclude And bStopExcludeLines) Then
-                            bStopItem = False
+                        bAddItem = True
+                        If doc.LineItems(iICount).Exclude And bStopExcludeLines Then
+                            bAddItem = False
                         End If
 
-                        If bStopItem Then
+                        If bAddItem Then
                             'Add in the Extra Product Info here...
                             lineItem = objSalesOrder.Items.Add
                             lineItem.Fields.Item("STOCK_CODE").Value = Left(doc.LineItems(iICount).Code, 30)

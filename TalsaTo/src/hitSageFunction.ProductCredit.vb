@@ -11,7 +11,7 @@ Partial Public Class hitSageFunction
         Dim oLine As Object = Nothing
         Dim i As Integer
         ' Per-line include flag, set to True and then cleared by each filter that applies.
-        Dim bDunno As Boolean = False
+        Dim bIncludeLine As Boolean = False
         Dim bUseForiegnCurrency As Boolean = False
         CreateProductCredit = False
 
@@ -168,32 +168,32 @@ Partial Public Class hitSageFunction
 
                     Case hitLineType.ProductService, hitLineType.PercentDiscount, hitLineType.PercentCharge
 
-                        bDunno = True
+                        bIncludeLine = True
 
                         ' Excluded and do-not-print lines are dropped only when the matching flag
                         ' is set. Rolled-up lines are always dropped, and sub-items are dropped in
                         ' header-only mode.
                         If doc.LineItems(i).Exclude And bStopExcludeLines Then
-                            bDunno = False
+                            bIncludeLine = False
                         End If
 
                         If doc.LineItems(i).DontPrint And bStopDontPrintLines Then
-                            bDunno = False
+                            bIncludeLine = False
                         End If
 
                         If doc.LineItems(i).RolledUp Then
-                            bDunno = False
+                            bIncludeLine = False
                         End If
 
                         If doc.LineItems(i).SubItem And bHeaderLineTypesOnly Then
-                            bDunno = False
+                            bIncludeLine = False
                         End If
 
                         If doc.LineItems(i).LineType = hitLineType.GroupHeader And Not bHeaderLineTypesOnly Then
-                            bDunno = False
+                            bIncludeLine = False
                         End If
 
-                        If bDunno Then
+                        If bIncludeLine Then
 
                             CreateProductCreditItem(doc.LineItems(i), oSage, oLine, bChangeSign, bUseForiegnCurrency, doc.ExchangeRate)
 
@@ -203,17 +203,17 @@ Partial Public Class hitSageFunction
 
                         If bCommentLines Then
 
-                            bDunno = True
+                            bIncludeLine = True
 
                             If doc.LineItems(i).Exclude And bStopExcludeLines Then
-                                bDunno = False
+                                bIncludeLine = False
                             End If
 
                             If doc.LineItems(i).DontPrint And bStopDontPrintLines Then
-                                bDunno = False
+                                bIncludeLine = False
                             End If
 
-                            If bDunno Then
+                            If bIncludeLine Then
 
                                 ' Comment, group header and header lines are all text-only lines
                                 ' with stock code "M" and a description of up to 120 characters.
@@ -237,17 +237,17 @@ Partial Public Class hitSageFunction
 
                             If bGroupHeaderLines Then
 
-                                bDunno = True
+                                bIncludeLine = True
 
                                 If doc.LineItems(i).Exclude And bStopExcludeLines Then
-                                    bDunno = False
+                                    bIncludeLine = False
                                 End If
 
                                 If doc.LineItems(i).DontPrint And bStopDontPrintLines Then
-                                    bDunno = False
+                                    bIncludeLine = False
                                 End If
 
-                                If bDunno Then
+                                If bIncludeLine Then
 
                                     oLine = oSage.Items.Add
                                     oLine.Fields.Item("STOCK_CODE").Value = "M"
@@ -263,17 +263,17 @@ Partial Public Class hitSageFunction
 
                         If bHeaderLines Then
 
-                            bDunno = True
+                            bIncludeLine = True
 
                             If doc.LineItems(i).Exclude And bStopExcludeLines Then
-                                bDunno = False
+                                bIncludeLine = False
                             End If
 
                             If doc.LineItems(i).DontPrint And bStopDontPrintLines Then
-                                bDunno = False
+                                bIncludeLine = False
                             End If
 
-                            If bDunno Then
+                            If bIncludeLine Then
 
                                 oLine = oSage.Items.Add
                                 oLine.Fields.Item("STOCK_CODE").Value = "M"
@@ -287,13 +287,13 @@ Partial Public Class hitSageFunction
 
                         ' Only the exclude filter applies here; do-not-print is ignored for this
                         ' line type.
-                        bDunno = True
+                        bIncludeLine = True
 
                         If doc.LineItems(i).Exclude And bStopExcludeLines Then
-                            bDunno = False
+                            bIncludeLine = False
                         End If
 
-                        If bDunno Then
+                        If bIncludeLine Then
 
                             oLine = oSage.Items.Add
                             oLine.Fields.Item("STOCK_CODE").Value = Left(doc.LineItems(i).Code, 30)

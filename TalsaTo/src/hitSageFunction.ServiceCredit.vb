@@ -69,7 +69,7 @@ Partial Public Class hitSageFunction
             If doc.SageCurrencyIndex <> 0 Then
                 oSageHeader.Header("CURRENCY").Value = doc.SageCurrencyIndex
                 oSageHeader.Header("CURRENCY_USED").Value = doc.SageCurrencyIndex
-                oSageHeader.Header("FOREIGN_RATE").Value = CDbl(doc.ExchangeRate)
+                oSageHeader.Header("FOREIGN_RATE").Value = doc.ExchangeRate
                 IsForeignCurrency = True
             End If
 

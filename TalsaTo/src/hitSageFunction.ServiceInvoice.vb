@@ -65,7 +65,7 @@ Partial Public Class hitSageFunction
                 ' the conversion of the carriage and discount amounts below.
                 oInvoice.Header("CURRENCY").Value = doc.SageCurrencyIndex
                 oInvoice.Header("CURRENCY_USED").Value = doc.SageCurrencyIndex
-                oInvoice.Header("FOREIGN_RATE").Value = CDbl(doc.ExchangeRate)
+                oInvoice.Header("FOREIGN_RATE").Value = doc.ExchangeRate
                 bCurrencyUsed = True
             End If
 
@@ -141,7 +141,7 @@ Partial Public Class hitSageFunction
                     ' With a foreign currency the discount total is multiplied by the exchange
                     ' rate, like carriage, but the percent is not, since it is a ratio.
                     ' SumNegativeLines 50 on NetPrice 500 at rate 1.2 gives 60 and 10 percent.
-                    oInvoice.Header("NETVALUE_DISCOUNT").Value = CDbl(IIf(bCurrencyUsed, doc.SumNegativeLines * doc.ExchangeRate, CDbl(doc.SumNegativeLines)))
+                    oInvoice.Header("NETVALUE_DISCOUNT").Value = CDbl(IIf(bCurrencyUsed, doc.SumNegativeLines * doc.ExchangeRate, doc.SumNegativeLines))
                     oInvoice.Header("NETVALUE_DISCOUNT_PERCENT").Value = CDbl((doc.SumNegativeLines / doc.NetPrice) * 100)
                 Else
                     ' This throw lands in the Catch below, so the error goes through ErrorHandler
