@@ -284,12 +284,12 @@ Public Class frmRegistration
             ' False, no message is shown.
             If lic.deleteRegInfoFile() Then
                 If lic.copyRegInfoFile() Then
-                    Dim errMsg As String = _
+                    Dim msg As String = _
                     String.Format("{0} license details successfully reset!" & vbCrLf _
                      & vbCrLf _
                      & "Please now click the Get License Info button to refresh the license information from the TalsaTo License Server.", _
                      My.Application.Info.ProductName)
-                    UserMessaging.InformationMessage(errMsg)
+                    UserMessaging.InformationMessage(msg)
                 End If
             End If
 

@@ -24,12 +24,10 @@ Public Class RegistrationManager
 
         ' Any failure here shows a fatal message and closes the form.
         Try
-            ' Inside this method ws names the splash screen, which hides the web service field of
-            ' the same name.
-            Dim ws As TalsaToSplash
-            ws = New TalsaToSplash
-            ws.Show()
-            ws.Update()
+            Dim frmSplash As TalsaToSplash
+            frmSplash = New TalsaToSplash
+            frmSplash.Show()
+            frmSplash.Update()
 
             'Set the version label on the form
             Me.Text = String.Format(Me.Text, My.Application.Info.Version.Major, My.Application.Info.Version.Minor, My.Application.Info.Version.Build)
@@ -118,7 +116,7 @@ Public Class RegistrationManager
             End If
 
             'Close the splash screen
-            ws.Close()
+            frmSplash.Close()
         Catch ex As Exception
             Dim StrMessage As String = "An error occurred starting the " & My.Application.Info.ProductName & "." & ControlChars.NewLine & ControlChars.NewLine & ex.Message
             UserMessaging.FatalErrorMessage(StrMessage)
